@@ -43,7 +43,7 @@ Partial Public Class Form1
 
         ' Lowercasing makes the check ignore case. The leading backslash makes the name start a
         ' path segment.
-        If LCase(Application.ExecutablePath).Contains("\seldanor.exe") = False Then
+        If LCase(Application.ExecutablePath).Contains(IO.Path.DirectorySeparatorChar & "seldanor.exe") = False Then
             splashForm3.Hide()
             Me.Activate()
             MsgBox(msg_check_file_names)

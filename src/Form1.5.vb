@@ -3,10 +3,6 @@ Imports System.Text.RegularExpressions
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' Auto selects the Unicode entry point on current Windows.
-    ''' </summary>
-    Private Declare Auto Function GetLongPathName Lib "kernel32.dll" Alias "GetLongPathName" (ByVal lpszShortPath As String, ByVal lpszLongPath As System.Text.StringBuilder, ByVal cchBuffer As Integer) As Integer
     Private Sub TextBox1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox1.TextChanged
 
         ' Resets any blue heading left by the section checkbox highlighting.
@@ -249,7 +245,7 @@ Partial Public Class Form1
                 matchlist.Sort()
                 ' The first line is read late-bound from the member of this form that has the
                 ' checkbox's Name. If that fails, the catch leaves the box empty.
-                RichTextBox1.Text = CallByName(Me, unval.Name, vbGetProperty) & vbCrLf & String.Join(vbCrLf, matchlist.ToArray)
+                RichTextBox1.Text = CallByName(Me, unval.Name, CallType.Get) & vbCrLf & String.Join(vbCrLf, matchlist.ToArray)
                 Dim mcounter As Integer = 0
                 For i As Integer = 0 To RichTextBox1.Lines.Length - 1
                     If i = 0 Then

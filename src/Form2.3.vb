@@ -8,7 +8,7 @@ Imports System.Text.RegularExpressions
 Imports System.Drawing
 Imports System.Collections.Generic
 
-Partial Public Class Form2
+Partial Public Class toolForm2
 	Inherits System.Windows.Forms.Form
 
 	Private Sub zonemaplist()

@@ -6,7 +6,7 @@ Imports System.Net.NetworkInformation
 Imports System.IO
 Imports Microsoft.Win32
 
-Partial Public Class Form2
+Partial Public Class toolForm2
     Inherits Form
 
     '-------------------etcinfo-------------------

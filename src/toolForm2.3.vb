@@ -305,79 +305,7 @@ Partial Public Class toolForm2
 
 
     '-----------------------------------------------
-    Private Sub FirewallRules()
-
-        For n As Integer = 1 To 20
-            If dgv2.Columns.Count = 1 Then
-                Exit For
-            Else
-                dgv2.Columns.RemoveAt(1)
-            End If
-        Next
-
-        tdwidth = New String() {"30", "50", "20"}
-        tdtitle = New String() {"DisplayName", "FilePath", "RegistryKey||Value"}
-
-        If tdwidth.Length <> tdtitle.Length Then
-            MsgBox("error column")
-            Exit Sub
-        End If
-        For i As Integer = 0 To tdwidth.Length - 1
-            dgv2.Columns.Add(i, tdtitle(i).ToString)
-            dgv2.Columns(i + 1).Width = (Width - 70) / 100 * tdwidth(i).ToString
-        Next
-        dgv2.Rows.Clear()
-
-        '--------------------------------------------------------------
-        Dim regkey As Microsoft.Win32.RegistryKey
-
-        Dim application, displayname As String
-        regkey = My.Computer.Registry.LocalMachine.OpenSubKey("SYSTEM\CurrentControlSet\services\SharedAccess\Parameters\FirewallPolicy\FirewallRules", False)
-        If Not regkey Is Nothing Then
-            For Each sk As String In regkey.GetValueNames()
-                Dim sv As String = regkey.GetValue(sk)
-                ' Rule values are pipe-separated fields, and the App and Name fields must each be
-                ' closed by a pipe. For example, "|App=C:\a.exe|Name=Foo|" yields application
-                ' "C:\a.exe" and name "Foo". Rules lacking either field are left out.
-                Dim m1 As Match = Regex.Match(sv, "\|App=(?<s1>[^\|]+)\|")
-                Dim m2 As Match = Regex.Match(sv, "\|Name=(?<s2>[^\|]+)\|")
-                If m1.Success And m2.Success Then
-                    application = m1.Result("${s1}")
-                    displayname = m2.Result("${s2}")
-                    ' Names beginning with "@" are resource references, and those rules are not
-                    ' listed.
-                    If Not Strings.Left(displayname, 1) = "@" Then
-                        ' Paths that do not exist as written get the placeholder icon. This
-                        ' includes paths with unexpanded environment variables.
-                        If System.IO.File.Exists(application) Then
-                            result = System.Drawing.Icon.ExtractAssociatedIcon(application)
-                        Else
-                            result = iconnull()
-                        End If
-                        ' The key path and value name are joined by "||" in one cell, matching the
-                        ' column title.
-                        dgv2.Rows.Add(result, displayname, application, "HKLM\SYSTEM\CurrentControlSet\services\SharedAccess\Parameters\FirewallPolicy\FirewallRules||" & sk)
-                    End If
-                End If
-            Next
-        End If
-
-        dgv2.Sort(dgv2.Columns(1), System.ComponentModel.ListSortDirection.Ascending)
-        dgv2.ClearSelection()
-    End Sub
-
-
     '-----------------------------------------------
-    Private Sub Button4_Click_1(ByVal sender As Object, ByVal e As System.EventArgs)
-        FirewallRules()
-
-        Dim btn As System.Windows.Forms.Button = TryCast(sender, System.Windows.Forms.Button)
-        colorset(btn)
-        Text = btn.Text
-        dgv2.ContextMenuStrip = reg_menu
-    End Sub
-
-
     '-----------------------------------------------
     Private Sub winsocklist()
 

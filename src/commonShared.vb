@@ -1,0 +1,76 @@
+Imports System.Runtime.CompilerServices
+Imports System.Runtime.InteropServices.ComTypes
+
+''' <summary>
+''' Helpers that Form1 and toolForm2 share: icons from a file, the last write time of a
+''' registry key, the grid's double buffering and opening an address in the browser.
+''' </summary>
+Public Module commonShared
+
+    Private Declare Auto Function ShellExtractIcon Lib "shell32.dll" Alias "ExtractIcon" (ByVal hInst As IntPtr, ByVal lpszExeFileName As String, ByVal nIconIndex As Integer) As IntPtr
+    Private Declare Auto Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
+
+    ''' <summary>
+    ''' The icon at index of the file (an .exe, .dll or .ico), or Nothing where it can't be read.
+    ''' </summary>
+    Public Function ExtractIcon(ByVal file As String, ByVal index As Integer) As Icon
+        Try
+            Dim hIcon As IntPtr = ShellExtractIcon(Process.GetCurrentProcess.Handle, file, index)
+            ' 0 means no icon at that index and 1 that the file is no icon source.
+            If hIcon.ToInt64 > 1 Then
+                Dim ico As Icon = CType(Icon.FromHandle(hIcon).Clone, Icon)
+                DestroyIcon(hIcon)
+                Return ico
+            End If
+        Catch ex As Exception
+        End Try
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' The last write time of hive ("HKCR", "HKCU" or "HKLM") \ subkey as text, or an error text.
+    ''' </summary>
+    Public Function lastwritetime(ByVal hive As String, ByVal subkey As String) As String
+        Dim hKey As Integer
+        Select Case hive
+            Case "HKCR"
+                hKey = &H80000000
+            Case "HKCU"
+                hKey = &H80000001
+            Case "HKLM"
+                hKey = &H80000002
+            Case Else
+                Return "Error.."
+        End Select
+        Try
+            Dim phkResult As IntPtr
+            If toolForm2.RegOpenKeyEx(hKey, subkey, 0, toolForm2.KEY_QUERY_VALUE, phkResult) <> 0 Then Return "Error.."
+            Dim ft As FILETIME
+            toolForm2.RegQueryInfoKey(phkResult.ToInt32, Nothing, 0, 0, 0, 0, 0, 0, 0, 0, 0, ft)
+            toolForm2.RegCloseKey(phkResult)
+            Return toolForm2.FileTimeToDateTime(ft).ToString
+        Catch ex As Exception
+            Return ex.Message
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Sets the grid's protected DoubleBuffered, so large lists redraw without flicker.
+    ''' </summary>
+    <Extension()>
+    Public Sub DoubleBuffered(ByVal dgv As DataGridView, ByVal setting As Boolean)
+        GetType(DataGridView).GetProperty("DoubleBuffered", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(dgv, setting, Nothing)
+    End Sub
+
+    ''' <summary>
+    ''' Opens the address in the default web browser.
+    ''' </summary>
+    Public Sub process_start(ByVal url As String)
+        Try
+            Process.Start(url)
+        Catch ex As Exception
+            MsgBox(ex.Message)
+        End Try
+    End Sub
+
+End Module

@@ -15,7 +15,7 @@ Public Module commonShared
     ''' </summary>
     Public Function ExtractIcon(ByVal file As String, ByVal index As Integer) As Icon
         Try
-            Dim hIcon As IntPtr = ShellExtractIcon(Process.GetCurrentProcess.Handle, file, index)
+            Dim hIcon As IntPtr = ShellExtractIcon(Runtime.InteropServices.Marshal.GetHINSTANCE(GetType(commonShared).Module), file, index)
             ' 0 means no icon at that index and 1 that the file is no icon source.
             If hIcon.ToInt64 > 1 Then
                 Dim ico As Icon = CType(Icon.FromHandle(hIcon).Clone, Icon)

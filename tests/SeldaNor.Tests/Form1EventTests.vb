@@ -65,10 +65,14 @@ Public Class Form1EventTests
     <Fact>
     Public Sub Copy_list_writes_every_row_to_a_file_in_the_log_folder()
         Dim f As Form1 = Scanned("C:\apps\userapp.exe")
+        ' The log folder is the test host's own (Application.StartupPath): only the new file is read
+        ' and removed.
         Dim log As String = Path.Combine(Application.StartupPath, "log")
-        If Directory.Exists(log) Then Directory.Delete(log, True)
+        Dim before As String() = If(Directory.Exists(log), Directory.GetFiles(log), {})
         Run(f, "GetClipboardAllToolStripMenuItem_Click", f, EventArgs.Empty)
-        Dim text As String = File.ReadAllText(Directory.GetFiles(log, common.search_str_replace(f.Text) & "_*.txt").Single)
+        Dim saved As String = Directory.GetFiles(log, common.search_str_replace(f.Text) & "_*.txt").Except(before).Single
+        Dim text As String = File.ReadAllText(saved)
+        File.Delete(saved)
         For Each row As DataGridViewRow In f.dgv.Rows
             Assert.Contains(row.Cells(0).Value & vbTab & row.Cells(2).Value & vbTab & row.Cells(3).Value & vbCrLf, text & vbCrLf)
         Next

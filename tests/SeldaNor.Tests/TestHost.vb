@@ -30,6 +30,11 @@ Public Module TestHost
         Next
         Directory.CreateDirectory(Path.Combine(Drive, "Windows", "System32", "drivers", "etc"))
         Directory.CreateDirectory(Path.Combine(Drive, "Windows", "System32", "Tasks"))
+        ' The stand-in programs the code starts, and the lower-case system32 link the start command makes.
+        For Each program As String In {"cmd.exe", "schtasks.exe", "netstat.exe"}
+            File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, program), Path.Combine(Drive, "Windows", "System32", program))
+        Next
+        Process.Start(New ProcessStartInfo("ln", "-s System32 """ & Path.Combine(Drive, "Windows", "system32") & """") With {.UseShellExecute = False}).WaitForExit()
     End Sub
 
     ''' <summary>Sets a value under HKCU, HKLM or HKCR ("HKLM\SOFTWARE\...").</summary>

@@ -38,6 +38,8 @@ chmod +x "$win"/*.exe "$win"/System32/*.exe
 export SystemDrive="$drive" windir="$win" SystemRoot="$win" ALLUSERSPROFILE="$drive/ProgramData" \
   PROGRAMFILES="$drive/Program Files" USERPROFILE="$profile" APPDATA="$profile/AppData/Roaming" \
   LOCALAPPDATA="$profile/AppData/Local" MONO_IOMAP=all PATH="$win/System32:$win:$PATH"
+# Windows finds environment variables whatever their case; the code asks for these spellings too.
+export WINDIR="$windir" systemroot="$SystemRoot" appdata="$APPDATA" localappdata="$LOCALAPPDATA"
 export MONO_REGISTRY_PATH="${MONO_REGISTRY_PATH:-$win/System32/config}"
 cd "$win"
 if [ -z "${DISPLAY:-}" ]; then

@@ -21,7 +21,7 @@ Public Class HostTests
         Seed(svc, "ImagePath", Drive & "\Program Files\evil\evil.exe")
         File.WriteAllText(Path.Combine(Drive, "Windows", "System32", "Tasks", "eviltask"),
             "<?xml version=""1.0"" encoding=""UTF-16""?>" & vbCrLf & "<Task><Actions><Exec><Command>C:\evil\task.exe</Command></Exec></Actions></Task>")
-        Using evil As Process = StartOnDrive("Program Files\evil\evil.exe".Replace("\", "/"))
+        Using evil As Process = StartOnDrive("Program Files/evil/evil.exe")
             Try
                 Dim main As New Form1()
                 Run(main, "filecreate")
@@ -39,6 +39,26 @@ Public Class HostTests
                 evil.Kill()
             End Try
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub Scan_leaves_out_drivers_and_Microsoft_tasks_and_colours_only_running_services()
+        TestHost.Fresh()
+        Seed("HKLM\SYSTEM\CurrentControlSet\Services\idlesvc", "Type", 32)
+        Seed("HKLM\SYSTEM\CurrentControlSet\Services\idlesvc", "ImagePath", Drive & "\Program Files\idle\idle.exe")
+        Seed("HKLM\SYSTEM\CurrentControlSet\Services\somedrv", "Type", 1)
+        Dim folder As String = Path.Combine(Drive, "Windows", "System32", "Tasks", "Microsoft", "Windows")
+        Directory.CreateDirectory(folder)
+        File.WriteAllText(Path.Combine(folder, "Defrag"), "<Task><Actions><Exec><Command>defrag.exe</Command></Exec></Actions></Task>")
+
+        Dim main As New Form1()
+        Run(main, "filecreate")
+
+        Dim names As List(Of String) = Column(main.dgv, 2)
+        Dim idle As DataGridViewRow = main.dgv.Rows(names.IndexOf("[05-SERVICE]**idlesvc"))
+        Assert.NotEqual(Color.MediumVioletRed, idle.Cells(3).Style.ForeColor)
+        Assert.DoesNotContain("[05-SERVICE]**somedrv", names)
+        Assert.DoesNotContain(names, Function(n) n.StartsWith("[06-TASKLST]"))
     End Sub
 
     <Fact>

@@ -355,6 +355,10 @@ Partial Public Class Form1
         End Select
     End Function
 
+    Private Function regfull(ByVal key As String) As String
+        Return regroot(key).Name & key.Substring(4)
+    End Function
+
     Private Function regopen(ByVal key As String, ByVal writable As Boolean) As RegistryKey
         Return regroot(key).OpenSubKey(key.Substring(5), writable)
     End Function
@@ -391,15 +395,15 @@ Partial Public Class Form1
     End Function
 
     ''' <summary>
-    ''' A key with its values and all its subkeys as .reg text.
+    ''' The key (named as "HKEY_CURRENT_USER\...") with its values and all its subkeys as .reg text.
     ''' </summary>
-    Private Function regkeytext(ByVal rk As RegistryKey) As String
-        Dim s As String = "[" & rk.Name & "]" & vbCrLf
+    Private Function regkeytext(ByVal rk As RegistryKey, ByVal fullname As String) As String
+        Dim s As String = "[" & fullname & "]" & vbCrLf
         For Each n As String In rk.GetValueNames
             s &= regvaltext(rk, n) & vbCrLf
         Next
         For Each sk As String In rk.GetSubKeyNames
-            s &= vbCrLf & regkeytext(rk.OpenSubKey(sk, False))
+            s &= vbCrLf & regkeytext(rk.OpenSubKey(sk, False), fullname & "\" & sk)
         Next
         Return s
     End Function
@@ -421,7 +425,7 @@ Partial Public Class Form1
         Try
             Dim rk As RegistryKey = regopen(key, False)
             If rk Is Nothing OrElse rk.GetValue(name) Is Nothing Then Return
-            regbackup("[" & rk.Name & "]" & vbCrLf & regvaltext(rk, name) & vbCrLf)
+            regbackup("[" & regfull(key) & "]" & vbCrLf & regvaltext(rk, name) & vbCrLf)
             regopen(key, True).DeleteValue(name)
             plog("[" & sec & "] Delete value " & key & " - " & name & " : OK")
         Catch ex As Exception
@@ -444,7 +448,7 @@ Partial Public Class Form1
         Try
             Dim rk As RegistryKey = regopen(key, False)
             If rk Is Nothing Then Return
-            regbackup(regkeytext(rk))
+            regbackup(regkeytext(rk, regfull(key)))
             rk.Close()
             regroot(key).DeleteSubKeyTree(key.Substring(5))
             plog("[" & sec & "] Delete key " & key & " : OK")
@@ -459,7 +463,7 @@ Partial Public Class Form1
     Private Sub regsetvalue(ByVal sec As String, ByVal key As String, ByVal name As String, ByVal value As Object, ByVal kind As RegistryValueKind)
         Try
             Dim rk As RegistryKey = regroot(key).CreateSubKey(key.Substring(5))
-            If rk.GetValue(name) IsNot Nothing Then regbackup("[" & rk.Name & "]" & vbCrLf & regvaltext(rk, name) & vbCrLf)
+            If rk.GetValue(name) IsNot Nothing Then regbackup("[" & regfull(key) & "]" & vbCrLf & regvaltext(rk, name) & vbCrLf)
             rk.SetValue(name, value, kind)
             plog("[" & sec & "] Set value " & key & " - " & name & " : OK")
         Catch ex As Exception

@@ -156,4 +156,29 @@ Public Class ProcessingTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub Processing_ends_a_program_and_removes_a_service_and_a_task_of_the_host()
+        TestHost.Fresh()
+        Dim exe As String = Path.Combine(Drive, "Program Files", "evil", "evil.exe")
+        Directory.CreateDirectory(Path.GetDirectoryName(exe))
+        File.Copy("/bin/sleep", exe)
+        Seed("HKLM\SYSTEM\CurrentControlSet\Services\evilsvc", "Type", 16)
+        Seed("HKLM\SYSTEM\CurrentControlSet\Services\evilsvc", "ImagePath", exe)
+        Dim task As String = Path.Combine(Drive, "Windows", "System32", "Tasks", "eviltask")
+        File.WriteAllText(task, "<Task><Actions><Exec><Command>C:\evil\task.exe</Command></Exec></Actions></Task>")
+        Dim main As New Form1()
+        WriteTxt(main, "False|[00-PROCESS]**evil|" & exe, "False|[05-SERVICE]**evilsvc|" & exe, "False|[06-TASKLST]**eviltask|C:\evil\task.exe")
+        Using evil As Process = Process.Start(New ProcessStartInfo(exe, "60") With {.UseShellExecute = False})
+            Try
+                Run(main, "processing")
+                Assert.True(evil.WaitForExit(5000))
+                Assert.Null(Registry.LocalMachine.OpenSubKey("SYSTEM\CurrentControlSet\Services\evilsvc"))
+                Assert.False(File.Exists(task))
+            Finally
+                If Not evil.HasExited Then evil.Kill()
+                Clean(main)
+            End Try
+        End Using
+    End Sub
+
 End Class

@@ -81,7 +81,7 @@ Partial Public Class toolForm2
         dgv2.Sort(dgv2.Columns(1), System.ComponentModel.ListSortDirection.Ascending)
         dgv2.ClearSelection()
     End Sub
-    Private Sub Button4_Click_1(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Button4_Click_1(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button04.Click
         Call FirewallRules()
         Dim bbutton As Button = TryCast(sender, Button)
         Call colorset(bbutton)
@@ -90,7 +90,7 @@ Partial Public Class toolForm2
     End Sub
 #End Region
 
-    Private Sub OpenWithNotepadToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OpenWithNotepadToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles OpenWithNotepadToolStripMenuItem.Click
         If File.Exists(Environ("WINDIR") & "\system32\drivers\etc\hosts") Then
             Try
                 ' The path is quoted so a Windows folder with spaces still reaches Notepad as one
@@ -203,7 +203,7 @@ Partial Public Class toolForm2
         dgv2.Sort(dgv2.Columns(1), System.ComponentModel.ListSortDirection.Ascending)
         dgv2.ClearSelection()
     End Sub
-    Private Sub Button9_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Button9_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button09.Click
         Call activexlist()
         Dim bbutton As Button = TryCast(sender, Button)
         Call colorset(bbutton)
@@ -249,7 +249,7 @@ Partial Public Class toolForm2
         dgv2.Sort(dgv2.Columns(1), System.ComponentModel.ListSortDirection.Ascending)
         dgv2.ClearSelection()
     End Sub
-    Private Sub Button10_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Button10_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button10.Click
         Call allowpopuplist()
         Dim bbutton As Button = TryCast(sender, Button)
         Call colorset(bbutton)

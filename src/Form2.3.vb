@@ -106,7 +106,7 @@ Partial Public Class toolForm2
 			listallsubkeys(lst, item)
 		Next
 	End Sub
-	Private Sub Button11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub Button11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button11.Click
 		' The grid is filled before the button colour and form title change. Sender must be a
 		' Button, or col.Text fails.
 		zonemaplist()
@@ -192,7 +192,7 @@ Partial Public Class toolForm2
 		End If
 	End Sub
 
-	Private Sub Button12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub Button12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button12.Click
 		namespacelist()
 		Dim col As Button = TryCast(sender, Button)
 		colorset(col)
@@ -366,7 +366,7 @@ Partial Public Class toolForm2
 		End If
 	End Sub
 
-	Private Sub Button06_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub Button06_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button06.Click
 		taskbartoolbar()
 		Dim col As Button = TryCast(sender, Button)
 		colorset(col)

@@ -18,7 +18,7 @@ Partial Public Class toolForm2
         btn_new_location()
     End Sub
 
-    Private Sub dgv_CellMouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs)
+    Private Sub dgv_CellMouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles dgv2.CellMouseDown
         Try
             ' A right click first moves the current cell under the mouse, so the context menu acts
             ' on that row. Header clicks throw here and are swallowed.

@@ -146,7 +146,7 @@ Partial Public Class toolForm2
 
 
     '-----------------------------------------------
-    Private Sub Button2_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Button2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button02.Click
         hostsread()
         ' sender must be a Button, since btn.Text is read without a check. Its text becomes the
         ' window title.
@@ -229,7 +229,7 @@ Partial Public Class toolForm2
 
 
     '-----------------------------------------------
-    Private Sub Button3_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Button3_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button03.Click
         driverslist()
         Dim btn As System.Windows.Forms.Button = TryCast(sender, System.Windows.Forms.Button)
         colorset(btn)
@@ -295,7 +295,7 @@ Partial Public Class toolForm2
 
 
     '-----------------------------------------------
-    Private Sub Button5_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Button5_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button05.Click
         msconfig()
         Dim btn As System.Windows.Forms.Button = TryCast(sender, System.Windows.Forms.Button)
         colorset(btn)

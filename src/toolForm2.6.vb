@@ -1,0 +1,192 @@
+Imports Microsoft.Win32
+Imports System.Text
+
+Partial Public Class toolForm2
+    Inherits System.Windows.Forms.Form
+
+    '-----------------------------------------------
+    Private Sub Button01_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button01.Click
+        uninstalllist()
+        Dim btn As System.Windows.Forms.Button = TryCast(sender, System.Windows.Forms.Button)
+        colorset(btn)
+        Text = btn.Text
+        dgv2.ContextMenuStrip = reg_menu
+    End Sub
+
+    '-----------------------------------------------
+    Private Sub Button21_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button21.Click
+        etcinfo()
+        Dim btn As System.Windows.Forms.Button = TryCast(sender, System.Windows.Forms.Button)
+        colorset(btn)
+        Text = btn.Text
+        ' System Information has no registry key column.
+        dgv2.ContextMenuStrip = blank_menu
+    End Sub
+
+    Private Sub CopyToClipboardAndSaveLogToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CopyToClipboardAndSaveLogToolStripMenuItem.Click, CopyToClipboardAndSaveLogToolStripMenuItem1.Click, CopyToClipboardAndSaveLogToolStripMenuItem2.Click
+        savelog()
+    End Sub
+
+    '-----------------------------------------------
+    Private Sub TextBox1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox1.TextChanged
+        If TextBox1.Text.Length = 0 Then
+            TextBox1.BackColor = Color.White
+            Return
+        End If
+
+        Dim bcolor As Integer = 0
+        Dim findro As Integer = 0
+        Dim templow As String = ""
+        ' As Form1's search: scanning bottom-up leaves bcolor at the topmost matching row, which is
+        ' scrolled into view. Matching is case-insensitive over every text column of the row.
+        For r As Integer = dgv2.Rows.Count - 1 To 0 Step -1
+            templow = ""
+            For c As Integer = 1 To dgv2.ColumnCount - 1
+                templow = templow & dgv2.Rows(r).Cells(c).Value & vbCrLf
+            Next
+            If LCase(templow).Contains(LCase(TextBox1.Text)) Then
+                dgv2.Rows(r).Cells(0).Style.BackColor = Color.Violet
+                bcolor = r
+                findro = findro + 1
+            Else
+                dgv2.Rows(r).Cells(0).Style.BackColor = Color.White
+            End If
+        Next
+        If findro = 0 Then
+            TextBox1.BackColor = Color.Gainsboro
+        Else
+            TextBox1.BackColor = Color.White
+            dgv2.FirstDisplayedScrollingRowIndex = bcolor
+        End If
+    End Sub
+
+    Private Sub TextBox1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox1.KeyPress
+        ' Enter clears the search box.
+        If e.KeyChar = ChrW(Keys.Enter) Then
+            TextBox1.Text = ""
+            e.Handled = True
+        End If
+    End Sub
+
+    '-----------------------------------------------
+    Private Sub ToolStripMenuItem1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem1.Click
+        Dim dr As DialogResult = MessageBox.Show(Me, Form1.msg_clr_all_eventlog, "SeldaNor", MessageBoxButtons.OKCancel, MessageBoxIcon.Exclamation)
+        If dr = Windows.Forms.DialogResult.Cancel Then Return
+        clearalleventlog()
+    End Sub
+
+    ''' <summary>
+    ''' Clears every event log of this machine. A log that cannot be cleared is skipped.
+    ''' </summary>
+    Private Sub clearalleventlog()
+        For Each elog As EventLog In EventLog.GetEventLogs()
+            Try
+                elog.Clear()
+            Catch ex As Exception
+            End Try
+        Next
+    End Sub
+
+    '-----------------------------------------------
+    Private Sub RemoveFromRegistryToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles RemoveFromRegistryToolStripMenuItem.Click
+        If Me.dgv2.SelectedRows.Count = 1 Then
+            ' The last column holds the registry key, or the key and value name joined by "||".
+            Dim regcol As String = CStr(dgv2.SelectedRows(0).Cells(dgv2.ColumnCount - 1).Value)
+            Dim dr As DialogResult = MessageBox.Show(Me, Form1.msg_delete__registry & vbCrLf & vbCrLf & regcol, "SeldaNor", MessageBoxButtons.OKCancel, MessageBoxIcon.Exclamation)
+            If dr = Windows.Forms.DialogResult.Cancel Then Return
+            removeregistry(dgv2.SelectedRows(0).Index)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Deletes what the row's registry column names: "key||value" deletes that value, a plain key
+    ''' deletes the key with its subkeys. A hive root is never deleted. What is deleted is first
+    ''' saved as .reg text under Backup, and the row then leaves the list.
+    ''' </summary>
+    Private Sub removeregistry(ByVal rowindex As Integer)
+        Dim regcol As String = CStr(dgv2.Rows(rowindex).Cells(dgv2.ColumnCount - 1).Value)
+        Dim keyname As String = regcol
+        Dim valuename As String = Nothing
+        If regcol.Contains("||") Then
+            keyname = Strings.Left(regcol, regcol.IndexOf("||"))
+            valuename = Mid(regcol, regcol.IndexOf("||") + 3)
+        ElseIf isabasekey(keyname) Then
+            Exit Sub
+        End If
+        ' "HKLM\SOFTWARE\X" splits into the hive "HKLM" and the subkey "SOFTWARE\X".
+        Dim hive As String = Split(keyname, "\")(0)
+        Dim subkey As String = Mid(keyname, hive.Length + 2)
+        Try
+            Dim regtext As New StringBuilder
+            regtext.AppendLine("Windows Registry Editor Version 5.00")
+            regtext.AppendLine()
+            regbackup(hivekey(hive).OpenSubKey(subkey, False), valuename, regtext)
+            IO.File.WriteAllText(Application.StartupPath & "\Backup\" & common.search_str_replace(regcol) & "_" & Now.ToString("yyyyMMddHHmmss") & ".reg", regtext.ToString, Encoding.Unicode)
+
+            If valuename Is Nothing Then
+                hivekey(hive).DeleteSubKeyTree(subkey, False)
+            Else
+                cusdelvalue(keyname, valuename)
+            End If
+            dgv2.Rows.RemoveAt(rowindex)
+        Catch ex As Exception
+            MsgBox(ex.Message)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Writes the key as .reg text: its header and values (only valuename when it is given), then
+    ''' each subkey in turn when the whole key is asked for. A missing key writes nothing.
+    ''' </summary>
+    Private Sub regbackup(ByVal regkey As RegistryKey, ByVal valuename As String, ByVal regtext As StringBuilder)
+        If regkey Is Nothing Then Exit Sub
+        regtext.AppendLine("[" & regkey.Name & "]")
+        Dim names() As String = regkey.GetValueNames()
+        If valuename IsNot Nothing Then names = New String() {valuename}
+        For Each vname As String In names
+            Dim value As Object = regkey.GetValue(vname, Nothing, RegistryValueOptions.DoNotExpandEnvironmentNames)
+            If value Is Nothing Then Continue For
+            Dim line As String
+            If vname.Length = 0 Then
+                line = "@="
+            Else
+                line = """" & regescape(vname) & """="
+            End If
+            ' Strings are quoted; DWORD is dword:8 hex digits; the other kinds are hex bytes, with
+            ' expandable and multi strings as UTF-16 text ending in a null character.
+            Select Case regkey.GetValueKind(vname)
+                Case RegistryValueKind.String
+                    line &= """" & regescape(CStr(value)) & """"
+                Case RegistryValueKind.DWord
+                    line &= "dword:" & Hex(value).PadLeft(8, "0"c).ToLower
+                Case RegistryValueKind.QWord
+                    line &= "hex(b):" & reghex(BitConverter.GetBytes(CLng(value)))
+                Case RegistryValueKind.ExpandString
+                    line &= "hex(2):" & reghex(Encoding.Unicode.GetBytes(CStr(value) & vbNullChar))
+                Case RegistryValueKind.MultiString
+                    line &= "hex(7):" & reghex(Encoding.Unicode.GetBytes(String.Join(vbNullChar, CType(value, String())) & vbNullChar & vbNullChar))
+                Case Else
+                    line &= "hex:" & reghex(CType(value, Byte()))
+            End Select
+            regtext.AppendLine(line)
+        Next
+        regtext.AppendLine()
+        If valuename Is Nothing Then
+            For Each sk As String In regkey.GetSubKeyNames()
+                regbackup(regkey.OpenSubKey(sk, False), Nothing, regtext)
+            Next
+        End If
+    End Sub
+
+    Private Function regescape(ByVal s As String) As String
+        Return s.Replace("\", "\\").Replace("""", "\""")
+    End Function
+
+    ''' <summary>
+    ''' Bytes as .reg hex text, e.g. {1, 171} gives "01,ab".
+    ''' </summary>
+    Private Function reghex(ByVal bytes() As Byte) As String
+        Return BitConverter.ToString(bytes).Replace("-", ",").ToLower
+    End Function
+
+End Class

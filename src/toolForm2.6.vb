@@ -120,7 +120,7 @@ Partial Public Class toolForm2
             Dim regtext As New StringBuilder
             regtext.AppendLine("Windows Registry Editor Version 5.00")
             regtext.AppendLine()
-            regbackup(hivekey(hive).OpenSubKey(subkey, False), valuename, regtext)
+            regbackup(hivekey(hive).OpenSubKey(subkey, False), hivekey(hive).Name & "\" & subkey, valuename, regtext)
             IO.File.WriteAllText(Application.StartupPath & "\Backup\" & common.search_str_replace(regcol) & "_" & Now.ToString("yyyyMMddHHmmss") & ".reg", regtext.ToString, Encoding.Unicode)
 
             If valuename Is Nothing Then
@@ -135,12 +135,13 @@ Partial Public Class toolForm2
     End Sub
 
     ''' <summary>
-    ''' Writes the key as .reg text: its header and values (only valuename when it is given), then
-    ''' each subkey in turn when the whole key is asked for. A missing key writes nothing.
+    ''' Writes the key, named keyname, as .reg text: its header and values (only valuename when it
+    ''' is given), then each subkey in turn when the whole key is asked for. A missing key writes
+    ''' nothing.
     ''' </summary>
-    Private Sub regbackup(ByVal regkey As RegistryKey, ByVal valuename As String, ByVal regtext As StringBuilder)
+    Private Sub regbackup(ByVal regkey As RegistryKey, ByVal keyname As String, ByVal valuename As String, ByVal regtext As StringBuilder)
         If regkey Is Nothing Then Exit Sub
-        regtext.AppendLine("[" & regkey.Name & "]")
+        regtext.AppendLine("[" & keyname & "]")
         Dim names() As String = regkey.GetValueNames()
         If valuename IsNot Nothing Then names = New String() {valuename}
         For Each vname As String In names
@@ -173,7 +174,7 @@ Partial Public Class toolForm2
         regtext.AppendLine()
         If valuename Is Nothing Then
             For Each sk As String In regkey.GetSubKeyNames()
-                regbackup(regkey.OpenSubKey(sk, False), Nothing, regtext)
+                regbackup(regkey.OpenSubKey(sk, False), keyname & "\" & sk, Nothing, regtext)
             Next
         End If
     End Sub

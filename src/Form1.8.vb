@@ -102,13 +102,7 @@ Partial Public Class Form1
         For Each row As DataGridViewRow In dgv.Rows
             lines.Add(CStr(row.Cells(0).Value) & vbTab & CStr(row.Cells(2).Value) & vbTab & CStr(row.Cells(3).Value))
         Next
-        Dim text As String = Me.Text & vbCrLf & String.Join(vbCrLf, lines.ToArray)
-        Try
-            Clipboard.SetText(text)
-        Catch ex As Exception
-        End Try
-        IO.Directory.CreateDirectory(Application.StartupPath & "\log")
-        IO.File.WriteAllText(Application.StartupPath & "\log\" & common.search_str_replace(Me.Text) & "_" & Now.ToString("yyyyMMddHHmmss") & ".txt", text)
+        savelist(Me.Text, lines)
     End Sub
 
     Private Sub OpenSeldaNorcomToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OpenSeldaNorcomToolStripMenuItem.Click

@@ -73,4 +73,18 @@ Public Module commonShared
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Copies a list, headed by its title, to the clipboard and saves it to
+    ''' log\[title]_[time].txt next to SeldaNor.exe.
+    ''' </summary>
+    Public Sub savelist(ByVal title As String, ByVal lines As List(Of String))
+        Dim text As String = title & vbCrLf & String.Join(vbCrLf, lines.ToArray)
+        Try
+            Clipboard.SetText(text)
+        Catch ex As Exception
+        End Try
+        IO.Directory.CreateDirectory(Application.StartupPath & "\log")
+        IO.File.WriteAllText(Application.StartupPath & "\log\" & common.search_str_replace(title) & "_" & Now.ToString("yyyyMMddHHmmss") & ".txt", text)
+    End Sub
+
 End Module

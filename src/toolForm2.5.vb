@@ -138,13 +138,7 @@ Partial Public Class toolForm2
             Next
             lines.Add(String.Join(vbTab, cells.ToArray))
         Next
-        Dim text As String = Me.Text & vbCrLf & String.Join(vbCrLf, lines.ToArray)
-        Try
-            Clipboard.SetText(text)
-        Catch ex As Exception
-        End Try
-        IO.Directory.CreateDirectory(Application.StartupPath & "\log")
-        IO.File.WriteAllText(Application.StartupPath & "\log\" & common.search_str_replace(Me.Text) & "_" & Now.ToString("yyyyMMddHHmmss") & ".txt", text)
+        savelist(Me.Text, lines)
     End Sub
 
 End Class

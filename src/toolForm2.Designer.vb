@@ -216,6 +216,7 @@ Partial Class toolForm2
         '
         'Column1
         '
+        Me.Column1.DefaultCellStyle.NullValue = Nothing
         Me.Column1.HeaderText = ""
         Me.Column1.ImageLayout = System.Windows.Forms.DataGridViewImageCellLayout.Zoom
         Me.Column1.Name = "Column1"

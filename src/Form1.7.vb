@@ -364,51 +364,6 @@ Partial Public Class Form1
     End Function
 
     ''' <summary>
-    ''' One value as a line of a .reg file, e.g. "name"="text", @=dword:00000001 or
-    ''' "name"=hex(2):25,00,... for an expandable string.
-    ''' </summary>
-    Private Function regvaltext(ByVal rk As RegistryKey, ByVal name As String) As String
-        Dim v As Object = rk.GetValue(name, Nothing, RegistryValueOptions.DoNotExpandEnvironmentNames)
-        Dim n As String = """" & name.Replace("\", "\\").Replace("""", "\""") & """"
-        If name = "" Then n = "@"
-        Dim b() As Byte
-        Dim t As String
-        Select Case rk.GetValueKind(name)
-            Case RegistryValueKind.DWord
-                Return n & "=dword:" & CInt(v).ToString("x8")
-            Case RegistryValueKind.Binary
-                b = v
-                t = "hex:"
-            Case RegistryValueKind.QWord
-                b = BitConverter.GetBytes(CLng(v))
-                t = "hex(b):"
-            Case RegistryValueKind.ExpandString
-                b = System.Text.Encoding.Unicode.GetBytes(v & vbNullChar)
-                t = "hex(2):"
-            Case RegistryValueKind.MultiString
-                b = System.Text.Encoding.Unicode.GetBytes(String.Join(vbNullChar, CType(v, String())) & vbNullChar & vbNullChar)
-                t = "hex(7):"
-            Case Else
-                Return n & "=""" & CStr(v).Replace("\", "\\").Replace("""", "\""") & """"
-        End Select
-        Return n & "=" & t & BitConverter.ToString(b).Replace("-", ",").ToLower
-    End Function
-
-    ''' <summary>
-    ''' The key (named as "HKEY_CURRENT_USER\...") with its values and all its subkeys as .reg text.
-    ''' </summary>
-    Private Function regkeytext(ByVal rk As RegistryKey, ByVal fullname As String) As String
-        Dim s As String = "[" & fullname & "]" & vbCrLf
-        For Each n As String In rk.GetValueNames
-            s &= regvaltext(rk, n) & vbCrLf
-        Next
-        For Each sk As String In rk.GetSubKeyNames
-            s &= vbCrLf & regkeytext(rk.OpenSubKey(sk, False), fullname & "\" & sk)
-        Next
-        Return s
-    End Function
-
-    ''' <summary>
     ''' Appends .reg text to this run's backup file, which starts with the regedit header. A
     ''' failure throws, so the caller deletes nothing that was not saved.
     ''' </summary>

@@ -1,3 +1,4 @@
+Imports Microsoft.Win32
 Imports System.Runtime.CompilerServices
 Imports System.Runtime.InteropServices.ComTypes
 
@@ -86,5 +87,50 @@ Public Module commonShared
         IO.Directory.CreateDirectory(Application.StartupPath & "\log")
         IO.File.WriteAllText(Application.StartupPath & "\log\" & common.search_str_replace(title) & "_" & Now.ToString("yyyyMMddHHmmss") & ".txt", text)
     End Sub
+
+    ''' <summary>
+    ''' One value as a line of a .reg file, e.g. "name"="text", @=dword:00000001 or
+    ''' "name"=hex(2):25,00,... for an expandable string.
+    ''' </summary>
+    Public Function regvaltext(ByVal rk As RegistryKey, ByVal name As String) As String
+        Dim v As Object = rk.GetValue(name, Nothing, RegistryValueOptions.DoNotExpandEnvironmentNames)
+        Dim n As String = """" & name.Replace("\", "\\").Replace("""", "\""") & """"
+        If name = "" Then n = "@"
+        Dim b() As Byte
+        Dim t As String
+        Select Case rk.GetValueKind(name)
+            Case RegistryValueKind.DWord
+                Return n & "=dword:" & CInt(v).ToString("x8")
+            Case RegistryValueKind.Binary
+                b = v
+                t = "hex:"
+            Case RegistryValueKind.QWord
+                b = BitConverter.GetBytes(CLng(v))
+                t = "hex(b):"
+            Case RegistryValueKind.ExpandString
+                b = System.Text.Encoding.Unicode.GetBytes(v & vbNullChar)
+                t = "hex(2):"
+            Case RegistryValueKind.MultiString
+                b = System.Text.Encoding.Unicode.GetBytes(String.Join(vbNullChar, CType(v, String())) & vbNullChar & vbNullChar)
+                t = "hex(7):"
+            Case Else
+                Return n & "=""" & CStr(v).Replace("\", "\\").Replace("""", "\""") & """"
+        End Select
+        Return n & "=" & t & BitConverter.ToString(b).Replace("-", ",").ToLower
+    End Function
+
+    ''' <summary>
+    ''' The key (named as "HKEY_CURRENT_USER\...") with its values and all its subkeys as .reg text.
+    ''' </summary>
+    Public Function regkeytext(ByVal rk As RegistryKey, ByVal fullname As String) As String
+        Dim s As String = "[" & fullname & "]" & vbCrLf
+        For Each n As String In rk.GetValueNames
+            s &= regvaltext(rk, n) & vbCrLf
+        Next
+        For Each sk As String In rk.GetSubKeyNames
+            s &= vbCrLf & regkeytext(rk.OpenSubKey(sk, False), fullname & "\" & sk)
+        Next
+        Return s
+    End Function
 
 End Module

@@ -117,11 +117,15 @@ Partial Public Class toolForm2
         Dim hive As String = Split(keyname, "\")(0)
         Dim subkey As String = Mid(keyname, hive.Length + 2)
         Try
-            Dim regtext As New StringBuilder
-            regtext.AppendLine("Windows Registry Editor Version 5.00")
-            regtext.AppendLine()
-            regbackup(hivekey(hive).OpenSubKey(subkey, False), hivekey(hive).Name & "\" & subkey, valuename, regtext)
-            IO.File.WriteAllText(Application.StartupPath & "\Backup\" & common.search_str_replace(regcol) & "_" & Now.ToString("yyyyMMddHHmmss") & ".reg", regtext.ToString, Encoding.Unicode)
+            Dim regkey As RegistryKey = hivekey(hive).OpenSubKey(subkey, False)
+            Dim regtext As String = "Windows Registry Editor Version 5.00" & vbCrLf & vbCrLf
+            If regkey Is Nothing Then
+            ElseIf valuename Is Nothing Then
+                regtext &= regkeytext(regkey, hivekey(hive).Name & "\" & subkey) & vbCrLf
+            ElseIf regkey.GetValue(valuename) IsNot Nothing Then
+                regtext &= "[" & hivekey(hive).Name & "\" & subkey & "]" & vbCrLf & regvaltext(regkey, valuename) & vbCrLf & vbCrLf
+            End If
+            IO.File.WriteAllText(Application.StartupPath & "\Backup\" & common.search_str_replace(regcol) & "_" & Now.ToString("yyyyMMddHHmmss") & ".reg", regtext, Encoding.Unicode)
 
             If valuename Is Nothing Then
                 hivekey(hive).DeleteSubKeyTree(subkey, False)
@@ -133,61 +137,5 @@ Partial Public Class toolForm2
             MsgBox(ex.Message)
         End Try
     End Sub
-
-    ''' <summary>
-    ''' Writes the key, named keyname, as .reg text: its header and values (only valuename when it
-    ''' is given), then each subkey in turn when the whole key is asked for. A missing key writes
-    ''' nothing.
-    ''' </summary>
-    Private Sub regbackup(ByVal regkey As RegistryKey, ByVal keyname As String, ByVal valuename As String, ByVal regtext As StringBuilder)
-        If regkey Is Nothing Then Exit Sub
-        regtext.AppendLine("[" & keyname & "]")
-        Dim names() As String = regkey.GetValueNames()
-        If valuename IsNot Nothing Then names = New String() {valuename}
-        For Each vname As String In names
-            Dim value As Object = regkey.GetValue(vname, Nothing, RegistryValueOptions.DoNotExpandEnvironmentNames)
-            If value Is Nothing Then Continue For
-            Dim line As String
-            If vname.Length = 0 Then
-                line = "@="
-            Else
-                line = """" & regescape(vname) & """="
-            End If
-            ' Strings are quoted; DWORD is dword:8 hex digits; the other kinds are hex bytes, with
-            ' expandable and multi strings as UTF-16 text ending in a null character.
-            Select Case regkey.GetValueKind(vname)
-                Case RegistryValueKind.String
-                    line &= """" & regescape(CStr(value)) & """"
-                Case RegistryValueKind.DWord
-                    line &= "dword:" & Hex(value).PadLeft(8, "0"c).ToLower
-                Case RegistryValueKind.QWord
-                    line &= "hex(b):" & reghex(BitConverter.GetBytes(CLng(value)))
-                Case RegistryValueKind.ExpandString
-                    line &= "hex(2):" & reghex(Encoding.Unicode.GetBytes(CStr(value) & vbNullChar))
-                Case RegistryValueKind.MultiString
-                    line &= "hex(7):" & reghex(Encoding.Unicode.GetBytes(String.Join(vbNullChar, CType(value, String())) & vbNullChar & vbNullChar))
-                Case Else
-                    line &= "hex:" & reghex(CType(value, Byte()))
-            End Select
-            regtext.AppendLine(line)
-        Next
-        regtext.AppendLine()
-        If valuename Is Nothing Then
-            For Each sk As String In regkey.GetSubKeyNames()
-                regbackup(regkey.OpenSubKey(sk, False), keyname & "\" & sk, Nothing, regtext)
-            Next
-        End If
-    End Sub
-
-    Private Function regescape(ByVal s As String) As String
-        Return s.Replace("\", "\\").Replace("""", "\""")
-    End Function
-
-    ''' <summary>
-    ''' Bytes as .reg hex text, e.g. {1, 171} gives "01,ab".
-    ''' </summary>
-    Private Function reghex(ByVal bytes() As Byte) As String
-        Return BitConverter.ToString(bytes).Replace("-", ",").ToLower
-    End Function
 
 End Class

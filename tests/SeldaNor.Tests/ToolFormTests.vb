@@ -111,8 +111,8 @@ Public Class ToolFormTests
         Assert.Null(Registry.CurrentUser.OpenSubKey(Uninstall & "\beta"))
         Assert.Equal(1, t.dgv2.Rows.Count)
         reg = File.ReadAllText(Directory.GetFiles(backup, "*.reg").Single)
-        Assert.Contains("[HKEY_CURRENT_USER\" & Uninstall & "\beta]" & Environment.NewLine & """DisplayName""=""Beta App""", reg)
-        Assert.Contains("[HKEY_CURRENT_USER\" & Uninstall & "\beta\sub]" & Environment.NewLine & """Note""=""kept with beta""", reg)
+        Assert.Contains("[HKEY_CURRENT_USER\" & Uninstall & "\beta]" & vbCrLf & """DisplayName""=""Beta App""", reg)
+        Assert.Contains("[HKEY_CURRENT_USER\" & Uninstall & "\beta\sub]" & vbCrLf & """Note""=""kept with beta""", reg)
         File.Delete(Directory.GetFiles(backup, "*.reg").Single)
 
         t.dgv2.Rows.Add(Nothing, "root", "", "HKCU")

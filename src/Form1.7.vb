@@ -380,7 +380,7 @@ Partial Public Class Form1
         Try
             Dim rk As RegistryKey = regopen(key, False)
             If rk Is Nothing OrElse rk.GetValue(name) Is Nothing Then Return
-            regbackup("[" & regfull(key) & "]" & vbCrLf & regvaltext(rk, name) & vbCrLf)
+            regbackup(regvalblock(rk, regfull(key), name))
             regopen(key, True).DeleteValue(name)
             plog("[" & sec & "] Delete value " & key & " - " & name & " : OK")
         Catch ex As Exception
@@ -418,7 +418,7 @@ Partial Public Class Form1
     Private Sub regsetvalue(ByVal sec As String, ByVal key As String, ByVal name As String, ByVal value As Object, ByVal kind As RegistryValueKind)
         Try
             Dim rk As RegistryKey = regroot(key).CreateSubKey(key.Substring(5))
-            If rk.GetValue(name) IsNot Nothing Then regbackup("[" & regfull(key) & "]" & vbCrLf & regvaltext(rk, name) & vbCrLf)
+            If rk.GetValue(name) IsNot Nothing Then regbackup(regvalblock(rk, regfull(key), name))
             rk.SetValue(name, value, kind)
             plog("[" & sec & "] Set value " & key & " - " & name & " : OK")
         Catch ex As Exception

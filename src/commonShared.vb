@@ -120,6 +120,13 @@ Public Module commonShared
     End Function
 
     ''' <summary>
+    ''' One value with its key's header line, as a block of a .reg file.
+    ''' </summary>
+    Public Function regvalblock(ByVal rk As RegistryKey, ByVal fullname As String, ByVal name As String) As String
+        Return "[" & fullname & "]" & vbCrLf & regvaltext(rk, name) & vbCrLf
+    End Function
+
+    ''' <summary>
     ''' The key (named as "HKEY_CURRENT_USER\...") with its values and all its subkeys as .reg text.
     ''' </summary>
     Public Function regkeytext(ByVal rk As RegistryKey, ByVal fullname As String) As String

@@ -123,7 +123,7 @@ Partial Public Class toolForm2
             ElseIf valuename Is Nothing Then
                 regtext &= regkeytext(regkey, hivekey(hive).Name & "\" & subkey) & vbCrLf
             ElseIf regkey.GetValue(valuename) IsNot Nothing Then
-                regtext &= "[" & hivekey(hive).Name & "\" & subkey & "]" & vbCrLf & regvaltext(regkey, valuename) & vbCrLf & vbCrLf
+                regtext &= regvalblock(regkey, hivekey(hive).Name & "\" & subkey, valuename) & vbCrLf
             End If
             IO.File.WriteAllText(Application.StartupPath & "\Backup\" & common.search_str_replace(regcol) & "_" & Now.ToString("yyyyMMddHHmmss") & ".reg", regtext, Encoding.Unicode)
 

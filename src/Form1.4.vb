@@ -55,8 +55,8 @@ Partial Public Class Form1
                     For Each z As String In filter_arraylist.fakeexear
 
                         If z = LCase(filename) Then
-                            If LCase(directoryname) <> LCase(Environ("windir")) & "\system32" And _
-                                LCase(directoryname) <> LCase(Environ("windir")) & "\syswow64" Then
+                            If LCase(directoryname) <> LCase(Path.Combine(Environ("windir"), "system32")) And _
+                                LCase(directoryname) <> LCase(Path.Combine(Environ("windir"), "syswow64")) Then
                                 aq.Add(myParamArray(1).Value)
                             End If
                         End If
@@ -1149,8 +1149,8 @@ Partial Public Class Form1
                     ' JSON doubles backslashes. A relative path has no ":\", so it is resolved
                     ' under the profile's Extensions folder, and forward slashes become
                     ' backslashes.
-                    If Not mxChrPath.Contains(":\") Then mxChrPath = chrExtPre & mxChrPath
                     mxChrPath = Replace(mxChrPath, "/", "\")
+                    If Not mxChrPath.Contains(":\") Then mxChrPath = chrExtPre & mxChrPath
                     'Google Chrome  
                     If chrExtPathInfo.Contains("\Google\Chrome\") Then
                         ' For Chrome only paths inside this profile folder are listed, and the

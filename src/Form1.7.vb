@@ -160,8 +160,8 @@ Partial Public Class Form1
                     Case "01"
                         regdelvalue(sec, "HKCU\Software\Microsoft\Windows\CurrentVersion\Run", vname)
                     Case "02"
-                        regdelvalue(sec, "HKLM\SOFTWARE\Microsoft\Windows\CurrentVersion\Run", vname)
-                        regdelvalue(sec, "HKLM\SOFTWARE\Wow6432Node\Microsoft\Windows\CurrentVersion\Run", vname)
+                        regdelvalue(sec, "HKLM\SOFTWARE\Microsoft\Windows\CurrentVersion\Run", vname, value)
+                        regdelvalue(sec, "HKLM\SOFTWARE\Wow6432Node\Microsoft\Windows\CurrentVersion\Run", vname, value)
                     Case "03"
                         regdelkey(sec, "HKLM\SOFTWARE\Microsoft\Windows\CurrentVersion\Explorer\Browser Helper Objects\" & name)
                         regdelkey(sec, "HKLM\SOFTWARE\Wow6432Node\Microsoft\Windows\CurrentVersion\Explorer\Browser Helper Objects\" & name)
@@ -184,8 +184,8 @@ Partial Public Class Form1
                     Case "07", "14"
                         pathdel(sec, value)
                     Case "08"
-                        regdelvalue(sec, "HKLM\SOFTWARE\Microsoft\Windows\CurrentVersion\Policies\Explorer\Run", vname)
-                        regdelvalue(sec, "HKCU\Software\Microsoft\Windows\CurrentVersion\Policies\Explorer\Run", vname)
+                        regdelvalue(sec, "HKLM\SOFTWARE\Microsoft\Windows\CurrentVersion\Policies\Explorer\Run", vname, value)
+                        regdelvalue(sec, "HKCU\Software\Microsoft\Windows\CurrentVersion\Policies\Explorer\Run", vname, value)
                     Case "15"
                         For Each k As String In {"HKCU\Software\Microsoft\Internet Explorer", "HKLM\SOFTWARE\Microsoft\Internet Explorer", "HKLM\SOFTWARE\Wow6432Node\Microsoft\Internet Explorer"}
                             Dim rk As RegistryKey = regopen(k, False)
@@ -281,6 +281,7 @@ Partial Public Class Form1
                             ' Byte 8 set to 1: no automatic detection, no script, no proxy.
                             Dim dcs() As Byte = conn.GetValue("DefaultConnectionSettings")
                             If dcs IsNot Nothing AndAlso dcs.Length > 8 Then
+                                dcs = dcs.Clone() ' a copy: the backup must hold the bytes as they were
                                 dcs(8) = 1
                                 regsetvalue(sec, inet & "\Connections", "DefaultConnectionSettings", dcs, RegistryValueKind.Binary)
                             End If
@@ -303,8 +304,8 @@ Partial Public Class Form1
                         ' The same test as the scan: a system file name running outside
                         ' windir\system32 and windir\syswow64.
                         killproc(sec, Function(x) filter_arraylist.fakeexear.Contains(LCase(Path.GetFileName(x))) And _
-                                     LCase(Path.GetDirectoryName(x)) <> LCase(Environ("windir")) & "\system32" And _
-                                     LCase(Path.GetDirectoryName(x)) <> LCase(Environ("windir")) & "\syswow64")
+                                     LCase(Path.GetDirectoryName(x)) <> LCase(Path.Combine(Environ("windir"), "system32")) And _
+                                     LCase(Path.GetDirectoryName(x)) <> LCase(Path.Combine(Environ("windir"), "syswow64")))
                     Case "98"
                         lastrun.Add(name)
                     Case "99"
@@ -374,12 +375,14 @@ Partial Public Class Form1
 
     ''' <summary>
     ''' Deletes a value ("" is the default value) after its backup. A missing key or value is
-    ''' skipped.
+    ''' skipped, and with shown so is one whose data the list shows otherwise (quotes removed,
+    ''' "N.A" when empty).
     ''' </summary>
-    Private Sub regdelvalue(ByVal sec As String, ByVal key As String, ByVal name As String)
+    Private Sub regdelvalue(ByVal sec As String, ByVal key As String, ByVal name As String, Optional ByVal shown As String = Nothing)
         Try
             Dim rk As RegistryKey = regopen(key, False)
             If rk Is Nothing OrElse rk.GetValue(name) Is Nothing Then Return
+            If shown IsNot Nothing AndAlso shown <> If(CStr(rk.GetValue(name)) = "", "N.A", Replace(CStr(rk.GetValue(name)), Chr(34), "")) Then Return
             regbackup(regvalblock(rk, regfull(key), name))
             regopen(key, True).DeleteValue(name)
             plog("[" & sec & "] Delete value " & key & " - " & name & " : OK")

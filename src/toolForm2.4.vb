@@ -183,7 +183,12 @@ Partial Public Class toolForm2
 
         dgv2.Rows.Clear()
 
-        For Each row As String In System.IO.Directory.GetFiles(Environment.GetFolderPath(Environment.SpecialFolder.SendTo), "*.*")
+        ' Without the folder the special path is "", so the user's SendTo folder is taken where
+        ' Windows keeps it; a folder that does not exist lists nothing.
+        Dim sendtopath As String = Environment.GetFolderPath(Environment.SpecialFolder.SendTo)
+        If sendtopath = "" Then sendtopath = Environ("APPDATA") & "\Microsoft\Windows\SendTo"
+        If Not System.IO.Directory.Exists(sendtopath) Then Exit Sub
+        For Each row As String In System.IO.Directory.GetFiles(sendtopath, "*.*")
             ' .ini entries are left out of the list. Any file whose icon cannot be read still gets
             ' a row, with the fallback icon.
             Select Case System.IO.Path.GetExtension(LCase(row))

@@ -181,4 +181,61 @@ Public Class ProcessingTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub Section_08_deletes_only_the_value_whose_data_the_row_shows()
+        TestHost.Fresh()
+        Seed("HKLM\SOFTWARE\Microsoft\Windows\CurrentVersion\Policies\Explorer\Run", "dup", """C:\apps\evil.exe"" /s")
+        Seed("HKCU\Software\Microsoft\Windows\CurrentVersion\Policies\Explorer\Run", "dup", "C:\apps\good.exe")
+        Dim main As New Form1()
+        WriteTxt(main, "False|[08-POLICYS]**dup|C:\apps\evil.exe /s", "True|[08-POLICYS]**dup|C:\apps\good.exe")
+        Try
+            Run(main, "processing")
+            Assert.Null(Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Policies\Explorer\Run").GetValue("dup"))
+            Assert.Equal("C:\apps\good.exe", Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Policies\Explorer\Run").GetValue("dup"))
+        Finally
+            Clean(main)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Section_66_backs_up_the_proxy_bytes_as_they_were()
+        TestHost.Fresh()
+        Dim conn As String = "HKCU\Software\Microsoft\Windows\CurrentVersion\Internet Settings\Connections"
+        Seed(conn, "DefaultConnectionSettings", New Byte() {70, 0, 0, 0, 5, 0, 0, 0, 11, 0})
+        Dim main As New Form1()
+        WriteTxt(main, "False|[66-LANCONN]**[DEFAULT]|" & Form1.list66)
+        Try
+            Run(main, "processing")
+            Assert.Equal(New Byte() {70, 0, 0, 0, 5, 0, 0, 0, 1, 0}, Registry.CurrentUser.OpenSubKey(conn.Substring(5)).GetValue("DefaultConnectionSettings"))
+            Assert.Contains("""DefaultConnectionSettings""=hex:46,00,00,00,05,00,00,00,0b,00", File.ReadAllText(Written(main, "backuppath")))
+        Finally
+            Clean(main)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Section_80_ends_a_system_file_name_running_outside_System32_only()
+        TestHost.Fresh()
+        Dim fake As String = Path.Combine(Drive, "Program Files", "fake", "svchost.exe")
+        Dim real As String = Path.Combine(Drive, "Windows", "System32", "svchost.exe")
+        Directory.CreateDirectory(Path.GetDirectoryName(fake))
+        File.Copy("/bin/sleep", fake)
+        File.Copy("/bin/sleep", real)
+        Dim main As New Form1()
+        WriteTxt(main, "False|[80-FAKEEXE]**[REMOVE]|" & Form1.list80)
+        Using fakeproc As Process = Process.Start(New ProcessStartInfo(fake, "60") With {.UseShellExecute = False}),
+              realproc As Process = Process.Start(New ProcessStartInfo(real, "60") With {.UseShellExecute = False})
+            Try
+                Run(main, "processing")
+                Assert.True(fakeproc.WaitForExit(5000))
+                Assert.False(realproc.HasExited)
+            Finally
+                For Each p As Process In {fakeproc, realproc}
+                    If Not p.HasExited Then p.Kill()
+                Next
+                Clean(main)
+            End Try
+        End Using
+    End Sub
+
 End Class

@@ -34,4 +34,18 @@ Public Class ScanTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub Scan_lists_a_Chrome_extension_of_the_profile()
+        TestHost.Fresh()
+        Dim profile As String = Environ("LOCALAPPDATA") & "\Google\Chrome\User Data\Default\"
+        IO.Directory.CreateDirectory(profile & "Extensions\abcd\1.0_0")
+        IO.File.WriteAllText(profile & "Secure Preferences", "{""extensions"":{""settings"":{""abcd"":{""manifest"":{""name"":""Evil Ext"",""version"":""1.0""},""path"":""abcd\\1.0_0""}}}}")
+
+        Dim main As New Form1()
+        Run(main, "filecreate")
+
+        Dim names As List(Of String) = Column(main.dgv, 2)
+        Assert.Equal(profile & "Extensions\abcd\1.0_0", main.dgv.Rows(names.IndexOf("[14-CHRPLUG]**Evil Ext")).Cells(3).Value)
+    End Sub
+
 End Class

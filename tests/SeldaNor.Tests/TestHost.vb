@@ -6,7 +6,7 @@ Imports System.Reflection
 ''' <summary>
 ''' What every test starts from: an empty registry (tests/run.sh points Mono's registry at a
 ''' folder of its own) and a new stand-in drive laid out like C:\, with the environment that the
-''' start command sets.
+''' start command sets, in the spellings the code asks for.
 ''' </summary>
 Public Module TestHost
 
@@ -23,7 +23,8 @@ Public Module TestHost
         Dim env As New Dictionary(Of String, String) From {
             {"SystemDrive", Drive}, {"windir", Path.Combine(Drive, "Windows")}, {"SystemRoot", Path.Combine(Drive, "Windows")},
             {"ALLUSERSPROFILE", Path.Combine(Drive, "ProgramData")}, {"PROGRAMFILES", Path.Combine(Drive, "Program Files")},
-            {"USERPROFILE", user}, {"APPDATA", Path.Combine(user, "AppData", "Roaming")}, {"LOCALAPPDATA", Path.Combine(user, "AppData", "Local")}}
+            {"USERPROFILE", user}, {"APPDATA", Path.Combine(user, "AppData", "Roaming")}, {"LOCALAPPDATA", Path.Combine(user, "AppData", "Local")},
+            {"WINDIR", Path.Combine(Drive, "Windows")}, {"systemroot", Path.Combine(Drive, "Windows")}, {"appdata", Path.Combine(user, "AppData", "Roaming")}, {"localappdata", Path.Combine(user, "AppData", "Local")}}
         For Each kv In env
             Environment.SetEnvironmentVariable(kv.Key, kv.Value)
             Directory.CreateDirectory(kv.Value)

@@ -123,4 +123,16 @@ Public Class ToolFormTests
         t.Dispose()
     End Sub
 
+    <Fact>
+    Public Sub Send_To_lists_the_files_of_the_users_SendTo_folder_but_desktop_ini()
+        Dim t As toolForm2 = Shown()
+        Dim folder As String = Path.Combine(Environ("APPDATA"), "Microsoft", "Windows", "SendTo")
+        Directory.CreateDirectory(folder)
+        File.WriteAllText(Path.Combine(folder, "Mail.lnk"), "TargetPath=C:\mail.exe")
+        File.WriteAllText(Path.Combine(folder, "desktop.ini"), "")
+        t.Button14.PerformClick()
+        Assert.Equal({"Mail.lnk"}, Rows(t).Select(Function(r) Path.GetFileName(r.Replace("\", "/"))))
+        t.Dispose()
+    End Sub
+
 End Class

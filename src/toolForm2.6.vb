@@ -23,6 +23,14 @@ Partial Public Class toolForm2
         dgv2.ContextMenuStrip = blank_menu
     End Sub
 
+    ''' <summary>
+    ''' The lists put Icons in the image column. Windows' grid converts an Icon to its bitmap to
+    ''' paint it, Mono's cannot, so the conversion is done here.
+    ''' </summary>
+    Private Sub dgv2_CellFormatting(ByVal sender As Object, ByVal e As DataGridViewCellFormattingEventArgs) Handles dgv2.CellFormatting
+        If TypeOf e.Value Is Icon Then e.Value = CType(e.Value, Icon).ToBitmap
+    End Sub
+
     Private Sub CopyToClipboardAndSaveLogToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CopyToClipboardAndSaveLogToolStripMenuItem.Click, CopyToClipboardAndSaveLogToolStripMenuItem1.Click, CopyToClipboardAndSaveLogToolStripMenuItem2.Click
         savelog()
     End Sub

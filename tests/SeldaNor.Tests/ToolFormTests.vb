@@ -132,6 +132,7 @@ Public Class ToolFormTests
         File.WriteAllText(Path.Combine(folder, "desktop.ini"), "")
         t.Button14.PerformClick()
         Assert.Equal({"Mail.lnk"}, Rows(t).Select(Function(r) Path.GetFileName(r.Replace("\", "/"))))
+        t.dgv2.DrawToBitmap(New Bitmap(t.dgv2.Width, t.dgv2.Height), t.dgv2.ClientRectangle) ' paints the row's icon
         t.Dispose()
     End Sub
 

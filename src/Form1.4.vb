@@ -36,9 +36,7 @@ Partial Public Class Form1
                 ' Processes whose ExecutablePath is null are skipped, so they add no row and no
                 ' name check.
                 If myParamArray(1).Value IsNot Nothing Then
-                    Dim filename As String = System.IO.Path.GetFileName(myParamArray(1).Value)
                     Dim filenamex As String = System.IO.Path.GetFileNameWithoutExtension(myParamArray(1).Value)
-                    Dim directoryname As String = System.IO.Path.GetDirectoryName(myParamArray(1).Value)
                     '=======================
                     If bf00.IndexOf(filenamex.ToLower) = -1 Then
                         ' Each row holds (checked, icon, "[NN-TAG]**name", path or value). Later
@@ -49,18 +47,7 @@ Partial Public Class Form1
                         dgv.Rows.Add(False, ProcessIcon, "[00-PROCESS]**" & filenamex, myParamArray(1).Value)
                         dgv.Rows(dgv.Rows.Count - 1).DefaultCellStyle.ForeColor = Color.Red
                     End If
-                    ' fakeexear holds lower-case file names. A running file with such a name
-                    ' counts only when it is outside windir\system32 and windir\syswow64, compared
-                    ' case-insensitively.
-                    For Each z As String In filter_arraylist.fakeexear
-
-                        If z = LCase(filename) Then
-                            If LCase(directoryname) <> LCase(Path.Combine(Environ("windir"), "system32")) And _
-                                LCase(directoryname) <> LCase(Path.Combine(Environ("windir"), "syswow64")) Then
-                                aq.Add(myParamArray(1).Value)
-                            End If
-                        End If
-                    Next
+                    If fakeexe(myParamArray(1).Value) Then aq.Add(myParamArray(1).Value)
                 End If
             Next
         Catch err As Exception

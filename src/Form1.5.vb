@@ -447,9 +447,14 @@ Partial Public Class Form1
     ''' Returns "" when the key is missing or reading throws, e.g. when the value does not exist.
     ''' </summary>
     Private Shared Function rvkvalue_hkcu(ByVal keyname As String, ByVal valuename As String) As String
+        Return rvkvalue(Microsoft.Win32.Registry.CurrentUser, keyname, valuename)
+    End Function
+
+    ''' <summary>rvkvalue_hkcu for any hive: toolForm2's rvkvalue_hklm reads HKLM through it.</summary>
+    Friend Shared Function rvkvalue(ByVal root As Microsoft.Win32.RegistryKey, ByVal keyname As String, ByVal valuename As String) As String
         Dim result As String = ""
         Try
-            Dim key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(keyname, False)
+            Dim key As Microsoft.Win32.RegistryKey = root.OpenSubKey(keyname, False)
             If Not key Is Nothing Then
                 Dim getValueType As Microsoft.Win32.RegistryValueKind
                 getValueType = key.GetValueKind(valuename)

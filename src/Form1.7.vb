@@ -301,11 +301,7 @@ Partial Public Class Form1
                             regdelkey(sec, k)
                         Next
                     Case "80"
-                        ' The same test as the scan: a system file name running outside
-                        ' windir\system32 and windir\syswow64.
-                        killproc(sec, Function(x) filter_arraylist.fakeexear.Contains(LCase(Path.GetFileName(x))) And _
-                                     LCase(Path.GetDirectoryName(x)) <> LCase(Path.Combine(Environ("windir"), "system32")) And _
-                                     LCase(Path.GetDirectoryName(x)) <> LCase(Path.Combine(Environ("windir"), "syswow64")))
+                        killproc(sec, AddressOf fakeexe)
                     Case "98"
                         lastrun.Add(name)
                     Case "99"
@@ -472,6 +468,17 @@ Partial Public Class Form1
             plog("[" & sec & "] Win32_Process : " & ex.Message)
         End Try
     End Sub
+
+    ''' <summary>
+    ''' What the scan lists and section 80 ends: a running file whose name is in fakeexear
+    ''' (lower-case names) and whose folder is not windir\system32 or windir\syswow64, compared
+    ''' case-insensitively.
+    ''' </summary>
+    Private Shared Function fakeexe(ByVal exepath As String) As Boolean
+        Dim folder As String = LCase(Path.GetDirectoryName(exepath))
+        Return filter_arraylist.fakeexear.Contains(LCase(Path.GetFileName(exepath))) And _
+            folder <> LCase(Path.Combine(Environ("windir"), "system32")) And folder <> LCase(Path.Combine(Environ("windir"), "syswow64"))
+    End Function
 
     ''' <summary>
     ''' Starts a program without a window. With wait, its output and exit code are logged.

@@ -104,25 +104,7 @@ Partial Public Class toolForm2
     ''' Returns "" when the key is missing or reading throws, as Form1's rvkvalue_hkcu does.
     ''' </summary>
     Private Shared Function rvkvalue_hklm(ByVal keyname As String, ByVal valuename As String) As String
-        Dim result As String = ""
-        Try
-            Dim key As RegistryKey = Registry.LocalMachine.OpenSubKey(keyname, False)
-            If key IsNot Nothing Then
-                Dim value As Object = key.GetValue(valuename)
-                Select Case key.GetValueKind(valuename)
-                    Case RegistryValueKind.MultiString
-                        result = String.Join("", CType(value, String()))
-                    Case RegistryValueKind.Binary
-                        result = BitConverter.ToString(CType(value, Byte())).Replace("-", "")
-                    Case RegistryValueKind.DWord
-                        result = Format(value, "X8")
-                    Case Else
-                        result = value.ToString
-                End Select
-            End If
-        Catch ex As Exception
-        End Try
-        Return result
+        Return Form1.rvkvalue(Registry.LocalMachine, keyname, valuename)
     End Function
 
     ''' <summary>

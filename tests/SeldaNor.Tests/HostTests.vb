@@ -4,14 +4,6 @@ Imports SeldaNor
 ''' <summary>The jobs that the stand-ins for the Windows host (stubs/) let run here.</summary>
 Public Class HostTests
 
-    ''' <summary>Starts a copy of /bin/sleep from the stand-in drive, as a Windows program would run.</summary>
-    Private Function StartOnDrive(ByVal relative As String) As Process
-        Dim exe As String = Path.Combine(Drive, relative)
-        Directory.CreateDirectory(Path.GetDirectoryName(exe))
-        File.Copy("/bin/sleep", exe)
-        Return Process.Start(New ProcessStartInfo(exe, "60") With {.UseShellExecute = False})
-    End Function
-
     <Fact>
     Public Sub Scan_lists_a_running_program_a_service_and_a_task_of_the_host()
         TestHost.Fresh()

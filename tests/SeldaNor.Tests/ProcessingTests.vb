@@ -160,15 +160,13 @@ Public Class ProcessingTests
     Public Sub Processing_ends_a_program_and_removes_a_service_and_a_task_of_the_host()
         TestHost.Fresh()
         Dim exe As String = Path.Combine(Drive, "Program Files", "evil", "evil.exe")
-        Directory.CreateDirectory(Path.GetDirectoryName(exe))
-        File.Copy("/bin/sleep", exe)
         Seed("HKLM\SYSTEM\CurrentControlSet\Services\evilsvc", "Type", 16)
         Seed("HKLM\SYSTEM\CurrentControlSet\Services\evilsvc", "ImagePath", exe)
         Dim task As String = Path.Combine(Drive, "Windows", "System32", "Tasks", "eviltask")
         File.WriteAllText(task, "<Task><Actions><Exec><Command>C:\evil\task.exe</Command></Exec></Actions></Task>")
         Dim main As New Form1()
         WriteTxt(main, "False|[00-PROCESS]**evil|" & exe, "False|[05-SERVICE]**evilsvc|" & exe, "False|[06-TASKLST]**eviltask|C:\evil\task.exe")
-        Using evil As Process = Process.Start(New ProcessStartInfo(exe, "60") With {.UseShellExecute = False})
+        Using evil As Process = StartOnDrive("Program Files/evil/evil.exe")
             Try
                 Run(main, "processing")
                 Assert.True(evil.WaitForExit(5000))
@@ -216,15 +214,9 @@ Public Class ProcessingTests
     <Fact>
     Public Sub Section_80_ends_a_system_file_name_running_outside_System32_only()
         TestHost.Fresh()
-        Dim fake As String = Path.Combine(Drive, "Program Files", "fake", "svchost.exe")
-        Dim real As String = Path.Combine(Drive, "Windows", "System32", "svchost.exe")
-        Directory.CreateDirectory(Path.GetDirectoryName(fake))
-        File.Copy("/bin/sleep", fake)
-        File.Copy("/bin/sleep", real)
         Dim main As New Form1()
         WriteTxt(main, "False|[80-FAKEEXE]**[REMOVE]|" & Form1.list80)
-        Using fakeproc As Process = Process.Start(New ProcessStartInfo(fake, "60") With {.UseShellExecute = False}),
-              realproc As Process = Process.Start(New ProcessStartInfo(real, "60") With {.UseShellExecute = False})
+        Using fakeproc As Process = StartOnDrive("Program Files/fake/svchost.exe"), realproc As Process = StartOnDrive("Windows/System32/svchost.exe")
             Try
                 Run(main, "processing")
                 Assert.True(fakeproc.WaitForExit(5000))

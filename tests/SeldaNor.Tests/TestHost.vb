@@ -38,6 +38,14 @@ Public Module TestHost
         Process.Start(New ProcessStartInfo("ln", "-s System32 """ & Path.Combine(Drive, "Windows", "system32") & """") With {.UseShellExecute = False}).WaitForExit()
     End Sub
 
+    ''' <summary>Starts a copy of /bin/sleep from the stand-in drive, as a Windows program would run.</summary>
+    Public Function StartOnDrive(ByVal relative As String) As Process
+        Dim exe As String = Path.Combine(Drive, relative)
+        Directory.CreateDirectory(Path.GetDirectoryName(exe))
+        File.Copy("/bin/sleep", exe)
+        Return Process.Start(New ProcessStartInfo(exe, "60") With {.UseShellExecute = False})
+    End Function
+
     ''' <summary>Sets a value under HKCU, HKLM or HKCR ("HKLM\SOFTWARE\...").</summary>
     Public Sub Seed(ByVal key As String, ByVal name As String, ByVal value As Object)
         Registry.SetValue(key.Replace("HKLM\", "HKEY_LOCAL_MACHINE\").Replace("HKCU\", "HKEY_CURRENT_USER\").Replace("HKCR\", "HKEY_CLASSES_ROOT\"), name, value)

@@ -565,11 +565,15 @@ Partial Public Class Form1
                 Dim cmdProcess As New Process()
                 cmdProcess.StartInfo = startInfo
                 cmdProcess.Start()
+                ' The error stream is drained in the background, so a long error output cannot
+                ' stall schtasks either.
+                cmdProcess.BeginErrorReadLine()
                 ' Standard output is read to the end before waiting. Otherwise a large task list
                 ' could fill the pipe and stall schtasks while this thread waits. The wait below
                 ' is capped at 10000 ms.
                 cmdoutputstr = cmdProcess.StandardOutput.ReadToEnd()
                 cmdProcess.WaitForExit(10000) ' Wait 10sec for the process to exit 
+                cmdProcess.Close()
 
                 ' Filters the output into blocks of text that contain task information 
                 Dim m() As String = Split(cmdoutputstr, "</Task>")
@@ -1014,10 +1018,10 @@ Partial Public Class Form1
 
                                 Dim regKeyNoEx35 As RegistryKey
                                 ' The 64-bit CLSID view is tried first, then Wow6432Node, then
-                                ' "N.A".
+                                ' "N.A". A key without a default value shows "N.A" too.
                                 regKeyNoEx35 = Registry.ClassesRoot.OpenSubKey("CLSID\" & ext35_GUID & "\InProcServer32", False)
                                 If regKeyNoEx35 IsNot Nothing Then
-                                    ext35_clsid = regKeyNoEx35.GetValue("")
+                                    ext35_clsid = regKeyNoEx35.GetValue("", "N.A")
 
                                     dgv.Rows.Add(True, My.Resources.drivers, "[21-SHELLEX]**" & "HKCR\" & t3 & "\" & key, ext35_clsid)
 
@@ -1025,7 +1029,7 @@ Partial Public Class Form1
                                     Dim Wow6432Node_User_Key2 As RegistryKey
                                     Wow6432Node_User_Key2 = Registry.ClassesRoot.OpenSubKey("Wow6432Node\CLSID\" & ext35_GUID & "\InProcServer32", False)
                                     If Wow6432Node_User_Key2 IsNot Nothing Then
-                                        ext35_clsid = Wow6432Node_User_Key2.GetValue("")
+                                        ext35_clsid = Wow6432Node_User_Key2.GetValue("", "N.A")
                                         dgv.Rows.Add(True, My.Resources.drivers, "[21-SHELLEX]**" & "HKCR\" & t3 & "\" & key, ext35_clsid)
 
                                     Else
@@ -1183,7 +1187,9 @@ Partial Public Class Form1
                 chrExtKeyword = Replace(chrExtKeyword, vbCrLf, "")
                 chrExtKeyword = Replace(chrExtKeyword, vbCrLf, "")
                 Dim mxData As Match
-                mxData = Regex.Match(chrExtKeyword, "path=(profiles/.*\.default)", RegexOptions.IgnoreCase)
+                ' The line breaks are gone, so the path stops before the next "=": it cannot run
+                ' on into the next profile.
+                mxData = Regex.Match(chrExtKeyword, "path=(profiles/[^=]*?\.default)", RegexOptions.IgnoreCase)
 
                 If mxData.Success Then
                     strProfile = Regex.Replace(mxData.Groups(1).Value, "profiles/", "", RegexOptions.IgnoreCase)

@@ -396,13 +396,13 @@ Partial Public Class Form1
                 If file_s < 1024 Then
                     file_s = file_s
                     file_t = "B"
-                ElseIf file_s / 1024 > 1 And file_s / 1024 < 1000 Then
+                ElseIf file_s / 1024 >= 1 And file_s / 1024 < 1024 Then
                     file_s = file_s / 1024
                     file_t = "K"
-                ElseIf file_s / 1024 / 1024 > 1 And file_s / 1024 / 1024 < 1000 Then
+                ElseIf file_s / 1024 / 1024 >= 1 And file_s / 1024 / 1024 < 1024 Then
                     file_s = file_s / 1024 / 1024
                     file_t = "M"
-                ElseIf file_s / 1024 / 1024 / 1024 > 1 And file_s / 1024 / 1024 / 1024 < 1000 Then
+                ElseIf file_s / 1024 / 1024 / 1024 >= 1 And file_s / 1024 / 1024 / 1024 < 1024 Then
                     file_s = file_s / 1024 / 1024 / 1024
                     file_t = "G"
                 End If
@@ -480,6 +480,7 @@ Partial Public Class Form1
                     Case Else
                         result = key.GetValue(valuename).ToString
                 End Select
+                key.Close()
             End If
         Catch ex As Exception
 

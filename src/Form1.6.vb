@@ -8,6 +8,12 @@ Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
     Private Sub BackgroundWorker1_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker1.DoWork
+        ' The details are read from and written to the form's controls, so the work runs on the
+        ' window's thread while the worker waits for it.
+        If InvokeRequired Then
+            Invoke(New System.ComponentModel.DoWorkEventHandler(AddressOf BackgroundWorker1_DoWork), sender, e)
+            Exit Sub
+        End If
         If TextBox1.Text.StartsWith("""") Then
             TextBox1.Text = ""
         End If
@@ -49,6 +55,7 @@ Partial Public Class Form1
                     End If
                 End If
                 RichTextBox1.Text &= vbCrLf & etc_write_d & " : " & reglastwrite
+                If rgKey IsNot Nothing Then rgKey.Close()
 
             Catch ex As Exception
 
@@ -86,6 +93,8 @@ Partial Public Class Form1
                 End If
                 RichTextBox1.Text &= " (" & scservice.DisplayName & "/" & srvstart & "/" & scservice.Status.ToString() & ")" & vbCrLf _
                 & sdesc
+                scservice.Close()
+                rgKey.Close()
             Catch ex As Exception
                 ' If the first attempt throws, this retry reads only the start type, so the
                 ' description line is left out.
@@ -100,6 +109,7 @@ Partial Public Class Form1
                         starttype = "Disabled"
                     End If
                     RichTextBox1.Text &= " (" & scservice.DisplayName & "/" & starttype & "/" & scservice.Status.ToString() & ")"
+                    scservice.Close()
                 Catch ex2 As Exception
                 End Try
             End Try

@@ -50,12 +50,15 @@ Partial Public Class toolForm2
 						rval = My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Software\Microsoft\Windows\CurrentVersion\Internet Settings\ZoneMap\Domains\" & s, "*", "")
 					End If
 				End If
-				' Only 2 and 4 are given a label and an icon here.
+				' Only 2 and 4 are given a label and an icon here; other zones get none.
 				If rval = "2" Then
 					tipe = "Trust"
 					result = ExtractIcon(Environ("WINDIR") & "\system32\shell32.dll", 13)
 				ElseIf rval = "4" Then
 					tipe = "Deny"
+					result = iconnull()
+				Else
+					tipe = ""
 					result = iconnull()
 				End If
 				If rval.ToString.Length > 0 Then
@@ -85,6 +88,7 @@ Partial Public Class toolForm2
 			Dim adKey As RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(regpath, False)
 			If Not adKey Is Nothing Then
 				Dim subkeyNames() As String = adKey.GetSubKeyNames()
+				adKey.Close()
 
 				For Each subKey As String In subkeyNames
 					Try
@@ -96,6 +100,7 @@ Partial Public Class toolForm2
 						Else
 							sublist.Add(regpath & "\" & subKey)
 						End If
+						adKey.Close()
 					Catch ex As Exception
 					End Try
 				Next
@@ -356,10 +361,15 @@ Partial Public Class toolForm2
 						regkey2 = My.Computer.Registry.ClassesRoot.OpenSubKey("CLSID" & "\" & item, False)
 						Dim toolbarnamex As String = regkey2.GetValue("")
 						regkey3 = My.Computer.Registry.ClassesRoot.OpenSubKey("CLSID" & "\" & item & "\InprocServer32", False)
-						Dim toolbarpathx As String = regkey3.GetValue("")
+						Dim toolbarpathx As String = "N.A"
+						If Not regkey3 Is Nothing Then toolbarpathx = regkey3.GetValue("")
 						dgv2.Rows.Add(result, toolbarnamex, toolbarpathx, "HKCR\CLSID\" & item)
+						regkey1.Close()
+						regkey2.Close()
+						If Not regkey3 Is Nothing Then regkey3.Close()
 					End If
 				Next
+				regkey0.Close()
 			End If
 			dgv2.Sort(dgv2.Columns(1), System.ComponentModel.ListSortDirection.Ascending)
 			dgv2.ClearSelection()

@@ -147,9 +147,9 @@ Partial Public Class toolForm2
             End If
 
             ' This must stay directly after the DisallowRun row is added, because it appends to
-            ' whichever row is currently last in the grid.
+            ' whichever row is currently last in the grid; without that row it appends nothing.
             Dim key As RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Policies\Explorer\DisallowRun", False)
-            If Not key Is Nothing Then
+            If Not key Is Nothing And Not value Is Nothing Then
                 Dim list As List(Of String) = New List(Of String)
                 For Each keyname In key.GetValueNames
                     value = key.GetValue(keyname)
@@ -239,6 +239,7 @@ Partial Public Class toolForm2
             ' From here on, the browser and proxy rows share this icon.
             result = ExtractIcon(Environ("WINDIR") & "\system32\shell32.dll", 220)
 
+            If Not key Is Nothing Then key.Close()
             key = My.Computer.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Internet Settings\Connections", False)
             If Not key Is Nothing Then
                 Dim Value3() As Byte = key.GetValue("DefaultConnectionSettings")
@@ -288,6 +289,7 @@ Partial Public Class toolForm2
                 End If
             End If
 
+            If Not key Is Nothing Then key.Close()
             key = My.Computer.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Internet Explorer\Main", False)
             If Not key Is Nothing Then
                 ' The multi-string value arrives as an array, and each page gets its own row.
@@ -379,6 +381,7 @@ Partial Public Class toolForm2
             End If
 
             value = Nothing
+            If Not key Is Nothing Then key.Close()
             key = My.Computer.Registry.LocalMachine.OpenSubKey("SYSTEM\CurrentControlSet\Control\Session Manager\Memory Management", False)
             If Not key Is Nothing Then
                 ' PagingFiles holds one entry per file and is enumerated late-bound, which relies
@@ -427,6 +430,7 @@ Partial Public Class toolForm2
                         ' The key is opened only to test that it exists. An adapter without a key
                         ' here gets no row, and the values are read through rvkvalue_hklm using
                         ' the same path.
+                        If Not key Is Nothing Then key.Close()
                         key = My.Computer.Registry.LocalMachine.OpenSubKey(strRegPath & "\" & nicGUID, False)
                         If Not key Is Nothing Then
                             Dim ipaddress As String = rvkvalue_hklm(strRegPath & "\" & nicGUID, "IPAddress")
@@ -441,6 +445,7 @@ Partial Public Class toolForm2
                     End If
                 End If
             Next objnic
+            If Not key Is Nothing Then key.Close()
 
             ' Clearing the selection means no row starts highlighted after the grid is filled.
             dgv2.ClearSelection()

@@ -51,6 +51,9 @@ Public Class Form3
         g.SetClip(pointRegion, System.Drawing.Drawing2D.CombineMode.Replace)
         g.ResetClip()
         g.DrawRectangle(myPen, r)
+        pointRegion.Dispose()
+        myPen.Dispose()
+        g.Dispose()
     End Sub
 
     Private Sub Form3_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load

@@ -4,6 +4,8 @@ Public Class Form4
     Private Sub Form4_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ListBox1.Items.Clear()
         ListBox2.Items.Clear()
+        ' Set first, so the font the lists apply below keeps the current bold style.
+        CheckBox1.Checked = Form1.Font.Bold
         fntn = Form1.Font.Name
         fnts = Form1.Font.Size
         Dim fonts As New System.Drawing.Text.InstalledFontCollection
@@ -15,6 +17,7 @@ Public Class Form4
                 ListBox1.SelectedIndex = ListBox1.Items.Count - 1
             End If
         Next
+        fonts.Dispose()
         Dim chkfound As Boolean = False
         For i As Integer = 8 To 15
             ListBox2.Items.Add(i)

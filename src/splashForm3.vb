@@ -26,6 +26,9 @@ Public Class splashForm3
         mgraphics.ResetClip()
 
         mgraphics.DrawRectangle(skiproy, rect)
+        reg.Dispose()
+        skiproy.Dispose()
+        mgraphics.Dispose()
     End Sub
 
     Private Sub Form3_Load(sender As Object, e As EventArgs) Handles MyBase.Load

@@ -27,6 +27,7 @@ Partial Public Class toolForm2
             Try
                 RegistryKey = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey(keyname, True)
                 RegistryKey.DeleteValue(valuename, False)
+                RegistryKey.Close()
             Catch ex As Exception
             End Try
         ElseIf Strings.Left(keyname, 4) = "HKCU" Then
@@ -34,6 +35,7 @@ Partial Public Class toolForm2
             Try
                 RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(keyname, True)
                 RegistryKey.DeleteValue(valuename, False)
+                RegistryKey.Close()
             Catch ex As Exception
             End Try
         ElseIf Strings.Left(keyname, 4) = "HKLM" Then
@@ -41,6 +43,7 @@ Partial Public Class toolForm2
             Try
                 RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(keyname, True)
                 RegistryKey.DeleteValue(valuename, False)
+                RegistryKey.Close()
             Catch ex As Exception
             End Try
         ElseIf Strings.Left(keyname, 3) = "HKU" Then
@@ -48,6 +51,7 @@ Partial Public Class toolForm2
             Try
                 RegistryKey = Microsoft.Win32.Registry.Users.OpenSubKey(keyname, True)
                 RegistryKey.DeleteValue(valuename, False)
+                RegistryKey.Close()
             Catch ex As Exception
             End Try
         ElseIf Strings.Left(keyname, 4) = "HKCC" Then
@@ -55,6 +59,7 @@ Partial Public Class toolForm2
             Try
                 RegistryKey = Microsoft.Win32.Registry.CurrentConfig.OpenSubKey(keyname, True)
                 RegistryKey.DeleteValue(valuename, False)
+                RegistryKey.Close()
             Catch ex As Exception
             End Try
         End If
@@ -284,8 +289,10 @@ Partial Public Class toolForm2
                 If Not subregkey Is Nothing Then
                     command = subregkey.GetValue("command", "N.A")
                     dgv2.Rows.Add(result, sk, command, "HKLM\SOFTWARE\Microsoft\Shared Tools\MSConfig\startupreg\" & sk)
+                    subregkey.Close()
                 End If
             Next
+            regkey.Close()
         End If
 
         ' Sorted by display name in column 1.
@@ -400,6 +407,7 @@ Partial Public Class toolForm2
                 libpath = Regex.Replace(libpath, "%systemroot%", Environ("windir"), RegexOptions.IgnoreCase)
                 libpath = Regex.Replace(libpath, "%windir%", Environ("windir"), RegexOptions.IgnoreCase)
                 dgv2.Rows.Add(My.Resources.drivers, displayname, libpath, "HKLM\" & lk)
+                regkey.Close()
             Catch ex As Exception
             End Try
         Next

@@ -112,9 +112,10 @@ Partial Public Class toolForm2
             Next
         End If
 
-        ' Sorting on column 1 puts identical rows next to each other, which the duplicate pass
-        ' below depends on.
-        dgv2.Sort(dgv2.Columns(1), System.ComponentModel.ListSortDirection.Ascending)
+        ' Sorting on the registry key (column 3) puts identical rows next to each other, which the
+        ' duplicate pass below depends on: rows of one key are read alike, while two keys may share
+        ' a name. The list is sorted by name after that pass.
+        dgv2.Sort(dgv2.Columns(3), System.ComponentModel.ListSortDirection.Ascending)
 
         ' remove duplicate line
         Dim tmp As String = ""
@@ -133,6 +134,7 @@ Partial Public Class toolForm2
                 dgv2.Rows.RemoveAt(i)
             End If
         Next
+        dgv2.Sort(dgv2.Columns(1), System.ComponentModel.ListSortDirection.Ascending)
 
         dgv2.ClearSelection()
 
@@ -271,6 +273,8 @@ Partial Public Class toolForm2
             p = New Process()
             p.StartInfo = si
             p.Start()
+            ' The error stream is drained in the background, so it cannot stall netstat.
+            p.BeginErrorReadLine()
 
             Dim output As String
             ' Standard output is read to the end before waiting. Waiting first could stall once
@@ -278,6 +282,7 @@ Partial Public Class toolForm2
             ' ended.
             output = p.StandardOutput.ReadToEnd()
             p.WaitForExit(20000) ' wait 20 seconds
+            p.Close()
             If output.Length > 0 Then
                 Dim proc1 As Process = Nothing
 
@@ -288,10 +293,10 @@ Partial Public Class toolForm2
                     tline = System.Text.RegularExpressions.Regex.Replace(tline, " {2,}", " ")
 
                     ' Groups: 1 is the protocol, 2 and 3 are the local address and port, 4 and 5
-                    ' the remote address and port, 6 the state and 7 the PID. The greedy address
-                    ' groups split at the last colon of each field, so an IPv6 address keeps its
-                    ' inner colons.
-                    Dim m As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(tline, "(..P) (.*):(.*) (.*):(.*) (.*) (\d+)")
+                    ' the remote address and port, 6 the state (empty on a UDP line, which has none)
+                    ' and 7 the PID. The greedy address groups split at the last colon of each
+                    ' field, so an IPv6 address keeps its inner colons.
+                    Dim m As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(tline, "(..P) (.*):(.*) (.*):(.*?) (.*?) ?(\d+)")
 
                     If m.Success Then
                         Dim stprocess As String
@@ -301,6 +306,7 @@ Partial Public Class toolForm2
                             proc1 = Process.GetProcessById(CInt(m.Groups(7).Value))
                             stprocess = proc1.ProcessName & "(" & m.Groups(7).Value & ")"
                         Catch ex As Exception
+                            proc1 = Nothing
                             stprocess = m.Groups(7).Value
                         End Try
                         Dim stfile As String

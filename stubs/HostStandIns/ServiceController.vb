@@ -74,6 +74,10 @@ Namespace System.ServiceProcess
             End Get
         End Property
 
+        ''' <summary>Nothing is held open by this stand-in.</summary>
+        Public Sub Close()
+        End Sub
+
         Public Sub [Stop]()
             For Each pid As Integer In Running()
                 Using p As Process = Process.GetProcessById(pid)

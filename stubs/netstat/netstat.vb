@@ -1,6 +1,6 @@
-' Stands in for Windows' netstat.exe. Only "netstat -nao": this machine's TCP connections, read
-' from /proc/net/tcp and /proc/net/tcp6, with the PID that owns each socket, in Windows' column
-' layout and with Windows' line ends (CRLF).
+' Stands in for Windows' netstat.exe. Only "netstat -nao": this machine's TCP connections and
+' UDP endpoints, read from /proc/net/tcp, tcp6, udp and udp6, with the PID that owns each socket,
+' in Windows' column layout (a UDP line has "*:*" and no state) and with Windows' line ends (CRLF).
 Imports System.Net
 Imports System.Runtime.InteropServices
 Imports System.Text
@@ -32,13 +32,18 @@ Module Netstat
         Next
         Dim out As New StringBuilder
         out.Append(vbCrLf & "Active Connections" & vbCrLf & vbCrLf & "  Proto  Local Address          Foreign Address        State           PID" & vbCrLf)
-        For Each table As String In {"/proc/net/tcp", "/proc/net/tcp6"}
+        For Each table As String In {"/proc/net/tcp", "/proc/net/tcp6", "/proc/net/udp", "/proc/net/udp6"}
             If Not File.Exists(table) Then Continue For
+            Dim udp As Boolean = table.Contains("udp")
             For Each line As String In File.ReadAllLines(table).Skip(1)
                 Dim f() As String = line.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
                 Dim pid As Integer = 0
                 owner.TryGetValue(f(9), pid)
-                out.Append(String.Format("  {0,-7}{1,-23}{2,-23}{3,-16}{4}", "TCP", Endpoint(f(1)), Endpoint(f(2)), States(Convert.ToInt32(f(3), 16)), pid) & vbCrLf)
+                If udp Then
+                    out.Append(String.Format("  {0,-7}{1,-23}{2,-39}{3}", "UDP", Endpoint(f(1)), "*:*", pid) & vbCrLf)
+                Else
+                    out.Append(String.Format("  {0,-7}{1,-23}{2,-23}{3,-16}{4}", "TCP", Endpoint(f(1)), Endpoint(f(2)), States(Convert.ToInt32(f(3), 16)), pid) & vbCrLf)
+                End If
             Next
         Next
         Console.Write(out.ToString)

@@ -35,6 +35,10 @@ Public Class Form1EventTests
         link(Path.Combine(TestHost.Drive, "C:", "apps", "evil.exe"), "C:\apps\evil.exe")
         Dim row As DataGridViewRow = SelectRow(f, "[01-HKCUREG]**userapp")
         Dim click As New DataGridViewCellMouseEventArgs(2, row.Index, 5, 5, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+        ' The details are filled from the window's thread: once the window and its details box have
+        ' their handles, as when shown, a control touched from the worker's thread throws.
+        Assert.True(f.Handle <> IntPtr.Zero AndAlso f.RichTextBox1.Handle <> IntPtr.Zero)
+        Control.CheckForIllegalCrossThreadCalls = True
         Run(f, "dgv_CellMouseDown", f.dgv, click)
         Assert.True(f.dotTimer2.Enabled)
         ' A second click while the worker is busy must start nothing (RunWorkerAsync would throw).
@@ -43,10 +47,24 @@ Public Class Form1EventTests
         While f.BackgroundWorker1.IsBusy AndAlso Now < until
             Application.DoEvents()
         End While
+        Control.CheckForIllegalCrossThreadCalls = False
         Directory.SetCurrentDirectory(cwd)
         Assert.False(f.dotTimer2.Enabled)
         Assert.Equal(Form1.list01, f.RichTextBox1.Lines(0))
         Assert.Contains("C:\apps\evil.exe(MD5:ac6ad5d9b99757c3a878f2d275ace198)", f.RichTextBox1.Text)
+    End Sub
+
+    <Fact>
+    Public Sub Font_dialog_keeps_the_bold_style_of_the_window()
+        TestHost.Fresh()
+        Dim main As Form1 = SeldaNor.My.MyProject.Forms.Form1
+        main.Font = New Font(FontFamily.GenericSansSerif, 9, FontStyle.Bold)
+        Dim dialog As New Form4()
+        dialog.Show()
+        Assert.True(dialog.CheckBox1.Checked)
+        Assert.True(main.Font.Bold)
+        dialog.Dispose()
+        main.Dispose()
     End Sub
 
     <Fact>

@@ -71,14 +71,18 @@ Public Class HostTests
     End Sub
 
     <Fact>
-    Public Sub Tcp_list_shows_the_connections_of_this_process()
+    Public Sub Tcp_list_shows_the_connections_and_udp_endpoints_of_this_process()
         TestHost.Fresh()
         Dim tool As New toolForm2()
+        Dim udp As New Net.Sockets.UdpClient(0)
         Run(tool, "tcpconnections")
 
         ' The test host talks to the test runner over a local TCP connection of its own.
         Dim me1 As Process = Process.GetCurrentProcess()
         Assert.Contains(me1.ProcessName & "(" & me1.Id & ")", Column(tool.dgv2, 1))
+        Dim port As String = CType(udp.Client.LocalEndPoint, Net.IPEndPoint).Port.ToString
+        Assert.Contains(tool.dgv2.Rows.Cast(Of DataGridViewRow), Function(r) CStr(r.Cells(3).Value) = port AndAlso CStr(r.Cells(7).Value) = "UDP")
+        udp.Close()
     End Sub
 
 End Class

@@ -24,11 +24,16 @@ Public Class ToolFormTests
         Seed("HKCR\CLSID\{t1}", "", "Bar Toolbar")
         Seed("HKCR\CLSID\{t1}\InprocServer32", "", "C:\apps\bar.dll")
         Seed("HKCR\CLSID\{t1}\Implemented Categories\{00021492-0000-0000-C000-000000000046}", "", "")
+        Seed("HKCR\CLSID\{t2}", "", "No Path Bar")
+        Seed("HKCR\CLSID\{t2}\Implemented Categories\{00021492-0000-0000-C000-000000000046}", "", "")
         Seed("HKCR\CLSID\{a1}", "", "Ax Control")
         Seed("HKLM\SOFTWARE\Microsoft\Code Store Database\Distribution Units\{a1}\DownloadInformation", "CODEBASE", "http://ax.example/ax.cab")
         Seed(Allow, "popup.example", New Byte() {0, 1})
         Seed(Allow, "other.example", 7)
         Seed("HKCU\Software\Microsoft\Windows\CurrentVersion\Internet Settings\ZoneMap\Domains\zone.example\www", "http", 2)
+        ' A top-level key is listed before a nested one: the intranet zone (1) follows a trusted one.
+        Seed("HKCU\Software\Microsoft\Windows\CurrentVersion\Internet Settings\ZoneMap\Domains\trusted.example", "http", 2)
+        Seed("HKCU\Software\Microsoft\Windows\CurrentVersion\Internet Settings\ZoneMap\Domains\intranet.example\www", "http", 1)
         Seed("HKLM\SOFTWARE\Microsoft\Windows\CurrentVersion\Explorer\Desktop\NameSpace\{n1}", "", "My Namespace")
         Seed("HKLM\HARDWARE\DESCRIPTION\System\CentralProcessor\0", "ProcessorNameString", "Test CPU 3000")
         File.WriteAllText(Path.Combine(Drive, "Windows", "System32", "drivers", "etc", "hosts"), "127.0.0.1 blocked.example" & vbCrLf)
@@ -49,9 +54,11 @@ Public Class ToolFormTests
     <InlineData("Button04", "Fw App|C:\apps\fw.exe|HKLM\SYSTEM\CurrentControlSet\services\SharedAccess\Parameters\FirewallPolicy\FirewallRules||{R1}")>
     <InlineData("Button05", "starter|C:\apps\starter.exe /s|HKLM\SOFTWARE\Microsoft\Shared Tools\MSConfig\startupreg\starter")>
     <InlineData("Button06", "Bar Toolbar|C:\apps\bar.dll|HKCR\CLSID\{t1}")>
+    <InlineData("Button06", "No Path Bar|N.A|HKCR\CLSID\{t2}")>
     <InlineData("Button09", "Ax Control|http://ax.example/ax.cab|HKLM\SOFTWARE\Microsoft\Code Store Database\Distribution Units\{a1}")>
     <InlineData("Button10", "popup.example|HKCU\Software\Microsoft\Internet Explorer\New Windows\Allow||popup.example")>
     <InlineData("Button11", "zone.example|www|Trust|HKCU\Software\Microsoft\Windows\CurrentVersion\Internet Settings\ZoneMap\Domains\zone.example\www")>
+    <InlineData("Button11", "intranet.example|www||HKCU\Software\Microsoft\Windows\CurrentVersion\Internet Settings\ZoneMap\Domains\intranet.example\www")>
     <InlineData("Button12", "{n1}|My Namespace|HKLM\SOFTWARE\Microsoft\Windows\CurrentVersion\Explorer\Desktop\NameSpace\{n1}")>
     <InlineData("Button21", " - Processor|Test CPU 3000")>
     Public Sub Each_button_fills_its_list_from_what_it_reads_and_marks_itself(ByVal button As String, ByVal row As String)

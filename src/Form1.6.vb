@@ -143,6 +143,7 @@ Partial Public Class Form1
                 If rgsubtask IsNot Nothing Then
                     reglastwrite = commonShared.lastwritetime("HKLM", "SOFTWARE\Microsoft\Windows NT\CurrentVersion\Schedule\TaskCache\Tree\" + tosearch)
                     RichTextBox1.Text &= vbCrLf & etc_write_d & " : " & reglastwrite
+                    rgsubtask.Close()
                 End If
             Catch ex As Exception
 

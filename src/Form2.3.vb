@@ -161,7 +161,9 @@ Partial Public Class toolForm2
 						dgv2.Rows.Add(result, keyname, v, "HKLM\" & j1 & "\" & keyname)
 					Catch ex As Exception
 					End Try
+					If Not sk Is Nothing Then sk.Close()
 				Next
+				regkey.Close()
 			End If
 			keyname = ""
 			k = ""
@@ -177,7 +179,9 @@ Partial Public Class toolForm2
 						dgv2.Rows.Add(result, keyname, v, "HKLM\" & j1 & "\" & keyname)
 					Catch ex As Exception
 					End Try
+					If Not sk Is Nothing Then sk.Close()
 				Next
+				regkey.Close()
 			End If
 			j1 = "SOFTWARE\Microsoft\Windows\CurrentVersion\Explorer\ControlPanel\NameSpace"
 			regkey = My.Computer.Registry.LocalMachine.OpenSubKey(j1, False)
@@ -190,7 +194,9 @@ Partial Public Class toolForm2
 						dgv2.Rows.Add(result, keyname, v, "HKLM\" & j1 & "\" & keyname)
 					Catch ex As Exception
 					End Try
+					If Not sk Is Nothing Then sk.Close()
 				Next
+				regkey.Close()
 			End If
 			dgv2.Sort(dgv2.Columns(1), System.ComponentModel.ListSortDirection.Ascending)
 			dgv2.ClearSelection()

@@ -74,6 +74,8 @@ Partial Public Class toolForm2
                     dgv2.Rows.Add(My.Resources.drivers, val2, val3, "HKCR\CLSID\" & val1)
                 Catch ex As Exception
                 End Try
+                If Not regkey1 Is Nothing Then regkey1.Close()
+                If Not regkey2 Is Nothing Then regkey2.Close()
 
                 Try
                     regkey1 = My.Computer.Registry.ClassesRoot.OpenSubKey("Wow6432Node\CLSID\" & val1, False)
@@ -83,8 +85,11 @@ Partial Public Class toolForm2
                     dgv2.Rows.Add(My.Resources.drivers, val2, val3, "HKCR\Wow6432Node\CLSID\" & val1)
                 Catch ex As Exception
                 End Try
+                If Not regkey1 Is Nothing Then regkey1.Close()
+                If Not regkey2 Is Nothing Then regkey2.Close()
 
             Next
+            regkey.Close()
         End If
 
         ' LocalMachine\SOFTWARE\Microsoft\Windows\CurrentVersion\Ext
@@ -99,6 +104,8 @@ Partial Public Class toolForm2
                     dgv2.Rows.Add(My.Resources.drivers, val2, val3, "HKCR\CLSID\" & val1)
                 Catch ex As Exception
                 End Try
+                If Not regkey1 Is Nothing Then regkey1.Close()
+                If Not regkey2 Is Nothing Then regkey2.Close()
 
                 Try
                     regkey1 = My.Computer.Registry.ClassesRoot.OpenSubKey("Wow6432Node\CLSID\" & val1, False)
@@ -108,8 +115,11 @@ Partial Public Class toolForm2
                     dgv2.Rows.Add(My.Resources.drivers, val2, val3, "HKCR\Wow6432Node\CLSID\" & val1)
                 Catch ex As Exception
                 End Try
+                If Not regkey1 Is Nothing Then regkey1.Close()
+                If Not regkey2 Is Nothing Then regkey2.Close()
 
             Next
+            regkey.Close()
         End If
 
         ' Sorting on the registry key (column 3) puts identical rows next to each other, which the
@@ -322,6 +332,7 @@ Partial Public Class toolForm2
                         Catch ex As Exception
                             result = iconnull()
                         End Try
+                        If Not proc1 Is Nothing Then proc1.Close()
                         dgv2.Rows.Add(result, stprocess, m.Groups(2).Value, m.Groups(3).Value, m.Groups(4).Value, m.Groups(5).Value, m.Groups(6).Value, m.Groups(1).Value)
 
                     End If
@@ -500,15 +511,19 @@ Partial Public Class toolForm2
                             ' The Filename column gets the InProcServer32 default value, and the
                             ' Description column gets the CLSID default name.
                             dgv2.Rows.Add(result, ptitle, val2, val3, fl1, "HKCR\PROTOCOLS\Handler\" & ptitle)
+                            regkey3.Close()
+                            regkey2.Close()
                         End If
 
                     End If
+                    regkey1.Close()
                     ' Reset so a handler without a CLSID value cannot reuse the previous handler's
                     ' values.
                     fl1 = Nothing
                     val3 = Nothing
                     val2 = Nothing
                 Next
+                regkey.Close()
             End If
 
         Catch ex As Exception
@@ -529,13 +544,17 @@ Partial Public Class toolForm2
                             fl1 = CType(regkey3.GetValue(""), String)
                             val3 = CType(regkey2.GetValue(""), String)
                             dgv2.Rows.Add(result, ptitle, val2, val3, fl1, "HKCR\Wow6432Node\PROTOCOLS\Handler\" & ptitle)
+                            regkey3.Close()
+                            regkey2.Close()
                         End If
 
                     End If
+                    regkey1.Close()
                     fl1 = Nothing
                     val3 = Nothing
                     val2 = Nothing
                 Next
+                regkey.Close()
             End If
 
         Catch ex As Exception

@@ -178,7 +178,7 @@ Partial Public Class Form1
         Catch ex As Exception
         End Try
     End Sub
-    Private Sub CheckBoxarrcheckedChanged(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub sectionCheckBox_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs)
         ' selchk is False until the timed confirmation has finished, so section checkboxes do
         ' nothing before then.
         If selchk = False Then Return
@@ -286,7 +286,7 @@ Partial Public Class Form1
                 Next
                 Timer1.Enabled = False
                 dgv.SuspendLayout()
-                ' Clearing selchk makes CheckBoxarrcheckedChanged ignore checkbox events while
+                ' Clearing selchk makes sectionCheckBox_CheckedChanged ignore checkbox events while
                 ' rows are rewritten and resorted.
                 selchk = False
                 For i As Integer = 0 To dgv.Rows.Count - 1

@@ -285,7 +285,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub Timer2_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dotTimer2.Tick
+    Private Sub dotTimer2_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dotTimer2.Tick
         dotint = dotint + 1
         ' The title cycles from 1 to 40 dots, then starts again at 1.
         If dotint > 40 Then dotint = 1

@@ -1736,7 +1736,7 @@ skip_deep_check:
 
                     ' The handler is attached after CheckState is set, so setting the initial
                     ' state does not raise CheckedChanged.
-                    AddHandler newcb.CheckedChanged, AddressOf CheckBoxarrcheckedChanged
+                    AddHandler newcb.CheckedChanged, AddressOf sectionCheckBox_CheckedChanged
                     tz = m_temp.Groups(1).Value
                 End If
 

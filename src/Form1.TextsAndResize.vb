@@ -214,7 +214,7 @@ Partial Public Class Form1
     ''' the button the press happens or on the form moving. downy holds the last press and is read
     ''' by the MouseUp handler below.
     ''' </summary>
-    Private Sub Butdick(sender As Object, e As EventArgs) Handles resizeButton2.MouseDown
+    Private Sub resizeButton2_MouseDown(sender As Object, e As EventArgs) Handles resizeButton2.MouseDown
         downy = Cursor.Position.Y
 
     End Sub
@@ -224,7 +224,7 @@ Partial Public Class Form1
     ''' of the first row of TableLayoutPanel2. Example: height 100, press at Y=300, release at Y=350
     ''' gives 150; release at Y=260 gives 60, which is then raised to 70.
     ''' </summary>
-    Private Sub ButtdClick(sender As Object, e As EventArgs) Handles resizeButton2.MouseUp
+    Private Sub resizeButton2_MouseUp(sender As Object, e As EventArgs) Handles resizeButton2.MouseUp
         Try
             Dim newHeight As Integer
             upy = Cursor.Position.Y

@@ -31,7 +31,7 @@ Public Class splashForm3
         mgraphics.Dispose()
     End Sub
 
-    Private Sub Form3_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub splashForm3_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
 
         ' Three disabled flat buttons at the same spot form the bar: btn2 is the 280 px track,

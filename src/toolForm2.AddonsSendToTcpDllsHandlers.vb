@@ -14,7 +14,7 @@ Partial Public Class toolForm2
     ''' Ext\PreApproved key. Each row shows the CLSID's default name, the InprocServer32 file and
     ''' the registry path. All keys are opened read-only.
     ''' </summary>
-    Private Sub adonlist()
+    Private Sub addonlist()
         Dim i As Integer = 1
 
         ' Removes every column except column 0, which holds the row icon, up to 20 columns. A grid
@@ -156,7 +156,7 @@ Partial Public Class toolForm2
 
     End Sub
     Private Sub Button20_Click(sender As Object, e As EventArgs) Handles Button20.Click
-        adonlist()
+        addonlist()
         Dim bt As Button = TryCast(sender, Button)
         colorset(bt)
 
@@ -217,7 +217,7 @@ Partial Public Class toolForm2
         dgv2.ClearSelection()
     End Sub
 
-    Private Sub Button1_Click_1(sender As Object, e As EventArgs) Handles Button14.Click
+    Private Sub Button14_Click(sender As Object, e As EventArgs) Handles Button14.Click
         sendto()
         Dim bt As Button = TryCast(sender, Button)
         colorset(bt)

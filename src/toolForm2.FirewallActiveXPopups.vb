@@ -81,7 +81,7 @@ Partial Public Class toolForm2
         dgv2.Sort(dgv2.Columns(1), System.ComponentModel.ListSortDirection.Ascending)
         dgv2.ClearSelection()
     End Sub
-    Private Sub Button4_Click_1(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button04.Click
+    Private Sub Button04_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button04.Click
         Call FirewallRules()
         Dim bbutton As Button = TryCast(sender, Button)
         Call colorset(bbutton)
@@ -203,7 +203,7 @@ Partial Public Class toolForm2
         dgv2.Sort(dgv2.Columns(1), System.ComponentModel.ListSortDirection.Ascending)
         dgv2.ClearSelection()
     End Sub
-    Private Sub Button9_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button09.Click
+    Private Sub Button09_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button09.Click
         Call activexlist()
         Dim bbutton As Button = TryCast(sender, Button)
         Call colorset(bbutton)

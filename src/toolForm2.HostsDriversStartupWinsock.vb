@@ -12,7 +12,7 @@ Partial Public Class toolForm2
     ''' with False. Any other failure, such as a missing key or no write access, is swallowed
     ''' without notice.
     ''' </summary>
-    Private Sub cusdelvalue(ByVal keyname As String, ByVal valuename As String)
+    Private Sub deleteregvalue(ByVal keyname As String, ByVal valuename As String)
         ' Long hive names are shortened first so each hive needs only one branch below. For
         ' example, "HKEY_LOCAL_MACHINE\SOFTWARE\X" becomes "HKLM\SOFTWARE\X".
         keyname = Regex.Replace(keyname, "^HKEY_CLASSES_ROOT\\", "HKCR\")
@@ -151,7 +151,7 @@ Partial Public Class toolForm2
 
 
     '-----------------------------------------------
-    Private Sub Button2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button02.Click
+    Private Sub Button02_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button02.Click
         hostsread()
         ' sender must be a Button, since btn.Text is read without a check. Its text becomes the
         ' window title.
@@ -234,7 +234,7 @@ Partial Public Class toolForm2
 
 
     '-----------------------------------------------
-    Private Sub Button3_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button03.Click
+    Private Sub Button03_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button03.Click
         driverslist()
         Dim btn As System.Windows.Forms.Button = TryCast(sender, System.Windows.Forms.Button)
         colorset(btn)
@@ -302,7 +302,7 @@ Partial Public Class toolForm2
 
 
     '-----------------------------------------------
-    Private Sub Button5_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button05.Click
+    Private Sub Button05_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button05.Click
         msconfig()
         Dim btn As System.Windows.Forms.Button = TryCast(sender, System.Windows.Forms.Button)
         colorset(btn)

@@ -15,7 +15,7 @@ Partial Public Class toolForm2
 
     '-----------------------------------------------
     Private Sub Button21_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button21.Click
-        etcinfo()
+        systeminfo()
         Dim btn As System.Windows.Forms.Button = TryCast(sender, System.Windows.Forms.Button)
         colorset(btn)
         Text = btn.Text
@@ -138,7 +138,7 @@ Partial Public Class toolForm2
             If valuename Is Nothing Then
                 hivekey(hive).DeleteSubKeyTree(subkey, False)
             Else
-                cusdelvalue(keyname, valuename)
+                deleteregvalue(keyname, valuename)
             End If
             dgv2.Rows.RemoveAt(rowindex)
         Catch ex As Exception

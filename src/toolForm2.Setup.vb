@@ -14,11 +14,11 @@ Partial Public Class toolForm2
     ''' </summary>
     Public Shared questionar As String = ""
 
-    Private Sub frmMainForm_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub toolForm2_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         btn_new_location()
     End Sub
 
-    Private Sub dgv_CellMouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles dgv2.CellMouseDown
+    Private Sub dgv2_CellMouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles dgv2.CellMouseDown
         Try
             ' A right click first moves the current cell under the mouse, so the context menu acts
             ' on that row. Header clicks throw here and are swallowed.
@@ -52,7 +52,7 @@ Partial Public Class toolForm2
     End Sub
 
 
-    Private Sub Form2_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub toolForm2_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim str As String
         Dim btn As System.Windows.Forms.Button
         Dim acolor As System.Drawing.Color
@@ -209,7 +209,7 @@ Partial Public Class toolForm2
     ''' Maps a root prefix to its predefined HKEY handle value. The match is a case-sensitive prefix
     ''' test, and -1 means no known root.
     ''' </summary>
-    Private Function ParseInput(ByVal key As String) As Integer
+    Private Function hivehandle(ByVal key As String) As Integer
         If (key.StartsWith("HKLM") OrElse key.StartsWith("HKEY_LOCAL_MACHINE")) Then
             Return &H80000002
         End If
@@ -226,7 +226,7 @@ Partial Public Class toolForm2
     End Function
 
     ''' <summary>
-    ''' Unlike ParseInput, this needs the whole string to be a root name, in any letter case.
+    ''' Unlike hivehandle, this needs the whole string to be a root name, in any letter case.
     ''' </summary>
     Private Function isabasekey(ByVal akey As String) As Boolean
 

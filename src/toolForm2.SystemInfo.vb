@@ -9,8 +9,7 @@ Imports Microsoft.Win32
 Partial Public Class toolForm2
     Inherits Form
 
-    '-------------------etcinfo-------------------
-    Private Sub etcinfo()
+    Private Sub systeminfo()
         ' Strips every column after column 0, which is kept and receives the icon passed as the
         ' first cell of each Rows.Add call. The loop stops after at most 20 removals, so any
         ' columns beyond 21 would stay.

@@ -53,7 +53,7 @@ Partial Public Class toolForm2
     ''' The root key of a short or long hive name.
     ''' </summary>
     Private Function hivekey(ByVal hive As String) As RegistryKey
-        Select Case ParseInput(hive)
+        Select Case hivehandle(hive)
             Case &H80000000
                 Return Registry.ClassesRoot
             Case &H80000001

@@ -259,7 +259,7 @@ Partial Public Class toolForm2
 		End If
 	End Sub
 
-	Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub Button07_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
 		sharedllslist()
 		Dim col As Button = TryCast(sender, Button)
 		colorset(col)

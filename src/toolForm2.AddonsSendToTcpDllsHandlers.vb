@@ -1,12 +1,6 @@
 Partial Public Class toolForm2
     Inherits System.Windows.Forms.Form
 
-    ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
-    '
-    '   System Information
-    '
-    ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
-
 #Region " Autoruns "
 
     ''' <summary>
@@ -162,9 +156,7 @@ Partial Public Class toolForm2
 
         Me.Text = bt.Text
 
-        ' mark
         Me.dgv2.ContextMenuStrip = Me.reg_menu
-        ' mark
     End Sub
 
 #End Region
@@ -200,18 +192,18 @@ Partial Public Class toolForm2
         Dim sendtopath As String = Environment.GetFolderPath(Environment.SpecialFolder.SendTo)
         If sendtopath = "" Then sendtopath = Environ("APPDATA") & "\Microsoft\Windows\SendTo"
         If Not System.IO.Directory.Exists(sendtopath) Then Exit Sub
-        For Each row As String In System.IO.Directory.GetFiles(sendtopath, "*.*")
+        For Each file As String In System.IO.Directory.GetFiles(sendtopath, "*.*")
             ' .ini entries are left out of the list. Any file whose icon cannot be read still gets
             ' a row, with the fallback icon.
-            Select Case System.IO.Path.GetExtension(LCase(row))
+            Select Case System.IO.Path.GetExtension(LCase(file))
                 Case ".ini"
                 Case Else
                     Try
-                        result = Drawing.Icon.ExtractAssociatedIcon(row)
+                        result = Drawing.Icon.ExtractAssociatedIcon(file)
                     Catch ex As Exception
                         result = iconnull()
                     End Try
-                    dgv2.Rows.Add(result, row)
+                    dgv2.Rows.Add(result, file)
             End Select
         Next
         dgv2.ClearSelection()
@@ -224,9 +216,7 @@ Partial Public Class toolForm2
 
         Me.Text = bt.Text
 
-        ' mark
         Me.dgv2.ContextMenuStrip = Me.reg_menu
-        ' mark
     End Sub
 
 
@@ -354,9 +344,7 @@ Partial Public Class toolForm2
         colorset(bt)
         Me.Text = bt.Text
 
-        ' mark
         Me.dgv2.ContextMenuStrip = Me.blank_menu
-        ' mark
     End Sub
 
 #End Region
@@ -392,7 +380,7 @@ Partial Public Class toolForm2
         result = commonShared.ExtractIcon(Environ("WINDIR") & "\system32\shell32.dll", 72)
         Dim regkey As Microsoft.Win32.RegistryKey
         regkey = My.Computer.Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Control\Session Manager\KnownDlls", False)
-        Dim fl1 As String = ""
+        Dim dllpath As String = ""
         Dim val2 As String = ""
         If regkey IsNot Nothing Then
             ' Each value under KnownDlls is resolved against system32. A file that exists gets its
@@ -404,9 +392,9 @@ Partial Public Class toolForm2
                 Catch ex As Exception
                 End Try
                 If val2.Length > 0 Then
-                    fl1 = Environ("windir") & "\system32\" & val2
-                    If IO.File.Exists(fl1) Then
-                        Dim fvi As FileVersionInfo = FileVersionInfo.GetVersionInfo(fl1)
+                    dllpath = Environ("windir") & "\system32\" & val2
+                    If IO.File.Exists(dllpath) Then
+                        Dim fvi As FileVersionInfo = FileVersionInfo.GetVersionInfo(dllpath)
                         Dim desp As String
                         Dim com As String
                         Try
@@ -418,7 +406,7 @@ Partial Public Class toolForm2
                         End Try
                         ' The last column holds the key path and the value name, separated by
                         ' "||".
-                        dgv2.Rows.Add(result, val1, fl1, com, desp, "HKLM\System\CurrentControlSet\Control\Session Manager\KnownDlls||" & val1)
+                        dgv2.Rows.Add(result, val1, dllpath, com, desp, "HKLM\System\CurrentControlSet\Control\Session Manager\KnownDlls||" & val1)
                     Else
                         dgv2.Rows.Add(result, val1, val2, "", "", "HKLM\System\CurrentControlSet\Control\Session Manager\KnownDlls||" & val1)
                     End If
@@ -435,9 +423,7 @@ Partial Public Class toolForm2
         colorset(bt)
         Me.Text = bt.Text
 
-        ' mark
         Me.dgv2.ContextMenuStrip = Me.reg_menu
-        ' mark
     End Sub
 
 #End Region
@@ -475,11 +461,10 @@ Partial Public Class toolForm2
 
         result = commonShared.ExtractIcon(Environ("WINDIR") & "\system32\shell32.dll", 72)
 
-        Dim ptitle As String = ""
+        Dim protocol As String = ""
 
         result = commonShared.ExtractIcon(Environ("WINDIR") & "\system32\shell32.dll", 72)
 
-        ' Win7 tested OK
         ' https://www.sevenforums.com/general-discussion/225103-remove-paint-net-right-click-open-add-program.html
         ' https://blogs.msdn.microsoft.com/asiatech/2015/10/16-how-to-check-32-bit-and-64-bit-in-registry/
         ' HKCR\PROTOCOLS\Handler
@@ -489,28 +474,28 @@ Partial Public Class toolForm2
         Dim regkey As Microsoft.Win32.RegistryKey
         Dim regkey1 As Microsoft.Win32.RegistryKey
         Dim regkey2 As Microsoft.Win32.RegistryKey
-        Dim fl1 As String
-        Dim val2 As String
-        Dim val3 As String
+        Dim description As String
+        Dim clsid As String
+        Dim serverpath As String
 
         ' An exception ends this hive's listing and shows the message. The Wow6432Node pass below
         ' still runs.
         Try
             regkey = My.Computer.Registry.ClassesRoot.OpenSubKey("PROTOCOLS\Handler", False)
             If regkey IsNot Nothing Then
-                For Each ptitle In regkey.GetSubKeyNames()
-                    regkey1 = My.Computer.Registry.ClassesRoot.OpenSubKey("PROTOCOLS\Handler\" & ptitle, False)
-                    val2 = CType(regkey1.GetValue("CLSID"), String)
-                    If Not val2 Is Nothing Then
-                        regkey2 = My.Computer.Registry.ClassesRoot.OpenSubKey("CLSID\" & val2 & "\InProcServer32", False)
+                For Each protocol In regkey.GetSubKeyNames()
+                    regkey1 = My.Computer.Registry.ClassesRoot.OpenSubKey("PROTOCOLS\Handler\" & protocol, False)
+                    clsid = CType(regkey1.GetValue("CLSID"), String)
+                    If Not clsid Is Nothing Then
+                        regkey2 = My.Computer.Registry.ClassesRoot.OpenSubKey("CLSID\" & clsid & "\InProcServer32", False)
 
                         If Not regkey2 Is Nothing Then
-                            Dim regkey3 As Microsoft.Win32.RegistryKey = My.Computer.Registry.ClassesRoot.OpenSubKey("CLSID\" & val2, False)
-                            fl1 = CType(regkey3.GetValue(""), String)
-                            val3 = CType(regkey2.GetValue(""), String)
+                            Dim regkey3 As Microsoft.Win32.RegistryKey = My.Computer.Registry.ClassesRoot.OpenSubKey("CLSID\" & clsid, False)
+                            description = CType(regkey3.GetValue(""), String)
+                            serverpath = CType(regkey2.GetValue(""), String)
                             ' The Filename column gets the InProcServer32 default value, and the
                             ' Description column gets the CLSID default name.
-                            dgv2.Rows.Add(result, ptitle, val2, val3, fl1, "HKCR\PROTOCOLS\Handler\" & ptitle)
+                            dgv2.Rows.Add(result, protocol, clsid, serverpath, description, "HKCR\PROTOCOLS\Handler\" & protocol)
                             regkey3.Close()
                             regkey2.Close()
                         End If
@@ -519,9 +504,9 @@ Partial Public Class toolForm2
                     regkey1.Close()
                     ' Reset so a handler without a CLSID value cannot reuse the previous handler's
                     ' values.
-                    fl1 = Nothing
-                    val3 = Nothing
-                    val2 = Nothing
+                    description = Nothing
+                    serverpath = Nothing
+                    clsid = Nothing
                 Next
                 regkey.Close()
             End If
@@ -533,26 +518,26 @@ Partial Public Class toolForm2
         Try
             regkey = My.Computer.Registry.ClassesRoot.OpenSubKey("Wow6432Node\PROTOCOLS\Handler", False)
             If regkey IsNot Nothing Then
-                For Each ptitle In regkey.GetSubKeyNames()
-                    regkey1 = My.Computer.Registry.ClassesRoot.OpenSubKey("Wow6432Node\PROTOCOLS\Handler\" & ptitle, False)
-                    val2 = CType(regkey1.GetValue("CLSID"), String)
-                    If Not val2 Is Nothing Then
-                        regkey2 = My.Computer.Registry.ClassesRoot.OpenSubKey("Wow6432Node\CLSID\" & val2 & "\InProcServer32", False)
+                For Each protocol In regkey.GetSubKeyNames()
+                    regkey1 = My.Computer.Registry.ClassesRoot.OpenSubKey("Wow6432Node\PROTOCOLS\Handler\" & protocol, False)
+                    clsid = CType(regkey1.GetValue("CLSID"), String)
+                    If Not clsid Is Nothing Then
+                        regkey2 = My.Computer.Registry.ClassesRoot.OpenSubKey("Wow6432Node\CLSID\" & clsid & "\InProcServer32", False)
 
                         If Not regkey2 Is Nothing Then
-                            Dim regkey3 As Microsoft.Win32.RegistryKey = My.Computer.Registry.ClassesRoot.OpenSubKey("Wow6432Node\CLSID\" & val2, False)
-                            fl1 = CType(regkey3.GetValue(""), String)
-                            val3 = CType(regkey2.GetValue(""), String)
-                            dgv2.Rows.Add(result, ptitle, val2, val3, fl1, "HKCR\Wow6432Node\PROTOCOLS\Handler\" & ptitle)
+                            Dim regkey3 As Microsoft.Win32.RegistryKey = My.Computer.Registry.ClassesRoot.OpenSubKey("Wow6432Node\CLSID\" & clsid, False)
+                            description = CType(regkey3.GetValue(""), String)
+                            serverpath = CType(regkey2.GetValue(""), String)
+                            dgv2.Rows.Add(result, protocol, clsid, serverpath, description, "HKCR\Wow6432Node\PROTOCOLS\Handler\" & protocol)
                             regkey3.Close()
                             regkey2.Close()
                         End If
 
                     End If
                     regkey1.Close()
-                    fl1 = Nothing
-                    val3 = Nothing
-                    val2 = Nothing
+                    description = Nothing
+                    serverpath = Nothing
+                    clsid = Nothing
                 Next
                 regkey.Close()
             End If
@@ -571,9 +556,7 @@ Partial Public Class toolForm2
         colorset(bt)
         Me.Text = bt.Text
 
-        ' mark
         Me.dgv2.ContextMenuStrip = Me.reg_menu
-        ' mark
     End Sub
 
 #End Region

@@ -28,8 +28,8 @@ Partial Public Class toolForm2
         key = My.Computer.Registry.LocalMachine.OpenSubKey("SYSTEM\CurrentControlSet\services\SharedAccess\Parameters\FirewallPolicy\FirewallRules", False)
         Dim matchApp As System.Text.RegularExpressions.Match
         Dim matchname As System.Text.RegularExpressions.Match
-        Dim pathWithName As String
-        Dim pathOnly As String
+        Dim displayName As String
+        Dim appPath As String
         Dim ruleName As String
         Dim rvalue As String
         If Not key Is Nothing Then
@@ -42,21 +42,21 @@ Partial Public Class toolForm2
                 matchApp = System.Text.RegularExpressions.Regex.Match(rvalue, "\|App=(?<s1>[^\|]+)\|")
                 matchname = System.Text.RegularExpressions.Regex.Match(rvalue, "\|Name=(?<s2>[^\|]+)\|")
                 If matchApp.Success And matchname.Success Then
-                    pathOnly = matchApp.Result("${s1}")
-                    pathWithName = matchname.Result("${s2}")
+                    appPath = matchApp.Result("${s1}")
+                    displayName = matchname.Result("${s2}")
                     ' Names starting with "@" are resource references, not readable text, and
                     ' those rules are left out.
-                    If Not Strings.Left(pathWithName, 1) = "@" Then
+                    If Not Strings.Left(displayName, 1) = "@" Then
                         ' The icon comes from the program file only when it exists. Otherwise a
                         ' placeholder is used, so a missing file never stops the row.
-                        If File.Exists(pathOnly) Then
-                            result = Icon.ExtractAssociatedIcon(pathOnly)
+                        If File.Exists(appPath) Then
+                            result = Icon.ExtractAssociatedIcon(appPath)
                         Else
                             result = CType(iconnull(), Icon)
                         End If
                         ' The key column joins the key path and the value name with "||", because
                         ' the rule is a value, not a subkey.
-                        dgv2.Rows.Add(result, pathWithName, pathOnly, "HKLM\SYSTEM\CurrentControlSet\services\SharedAccess\Parameters\FirewallPolicy\FirewallRules||" & ruleName)
+                        dgv2.Rows.Add(result, displayName, appPath, "HKLM\SYSTEM\CurrentControlSet\services\SharedAccess\Parameters\FirewallPolicy\FirewallRules||" & ruleName)
                     End If
                 End If
             Next
@@ -145,19 +145,19 @@ Partial Public Class toolForm2
             Dim subNames() As String = tkey.GetSubKeyNames
             For I As Integer = 0 To subNames.Length - 1
                 subname = subNames(I)
-                Dim keyc As Microsoft.Win32.RegistryKey
+                Dim clsidKey As Microsoft.Win32.RegistryKey
                 ' Each distribution unit name is looked up as a CLSID, and units with no class key
                 ' are not listed.
-                keyc = My.Computer.Registry.ClassesRoot.OpenSubKey("CLSID\" & subname, False)
-                If Not keyc Is Nothing Then
+                clsidKey = My.Computer.Registry.ClassesRoot.OpenSubKey("CLSID\" & subname, False)
+                If Not clsidKey Is Nothing Then
                     Try
-                        activex = keyc.GetValue("", "")
-                        Dim keype As Microsoft.Win32.RegistryKey
-                        keype = My.Computer.Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\Code Store Database\Distribution Units\" & subname & "\DownloadInformation", False)
-                        If Not keype Is Nothing Then
+                        activex = clsidKey.GetValue("", "")
+                        Dim downloadKey As Microsoft.Win32.RegistryKey
+                        downloadKey = My.Computer.Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\Code Store Database\Distribution Units\" & subname & "\DownloadInformation", False)
+                        If Not downloadKey Is Nothing Then
                             ' "N.A" marks download information with no CODEBASE. An empty URL
                             ' means there is no download information key at all.
-                            url = keype.GetValue("CODEBASE", "N.A")
+                            url = downloadKey.GetValue("CODEBASE", "N.A")
                         Else
                             url = ""
                         End If
@@ -179,15 +179,15 @@ Partial Public Class toolForm2
             Dim subNames() As String = tkey.GetSubKeyNames
             For I As Integer = 0 To subNames.Length - 1
                 subname = subNames(I)
-                Dim keyc As Microsoft.Win32.RegistryKey
-                keyc = My.Computer.Registry.ClassesRoot.OpenSubKey("Wow6432Node\CLSID\" & subname, False)
-                If Not keyc Is Nothing Then
+                Dim clsidKey As Microsoft.Win32.RegistryKey
+                clsidKey = My.Computer.Registry.ClassesRoot.OpenSubKey("Wow6432Node\CLSID\" & subname, False)
+                If Not clsidKey Is Nothing Then
                     Try
-                        activex = keyc.GetValue("", "")
-                        Dim keype As Microsoft.Win32.RegistryKey
-                        keype = My.Computer.Registry.LocalMachine.OpenSubKey("SOFTWARE\Wow6432Node\Microsoft\Code Store Database\Distribution Units\" & subname & "\DownloadInformation", False)
-                        If Not keype Is Nothing Then
-                            url = keype.GetValue("CODEBASE", "N.A")
+                        activex = clsidKey.GetValue("", "")
+                        Dim downloadKey As Microsoft.Win32.RegistryKey
+                        downloadKey = My.Computer.Registry.LocalMachine.OpenSubKey("SOFTWARE\Wow6432Node\Microsoft\Code Store Database\Distribution Units\" & subname & "\DownloadInformation", False)
+                        If Not downloadKey Is Nothing Then
+                            url = downloadKey.GetValue("CODEBASE", "N.A")
                         Else
                             url = ""
                         End If

@@ -104,23 +104,23 @@ Partial Public Class toolForm2
             ' A row holding the file path marks where that file's lines begin. It is Aqua for
             ' hosts and LightPink for hosts.ics.
             dgv2.Rows(dgv2.Rows.Count - 1).DefaultCellStyle.BackColor = Color.Aqua
-            Dim getlines As Integer = 0
+            Dim linecount As Integer = 0
             Dim sr As New StreamReader(path)
 
             '如果hosts檔案有太多內容則只列1000行
-            Dim columns = sr.ReadLine
+            Dim line = sr.ReadLine
             ' Only the first 1000 lines are listed. After that, three marker rows are added and
             ' reading stops.
-            While columns IsNot Nothing
-                dgv2.Rows.Add(My.Resources.hosts, columns)
-                getlines += 1
-                If getlines = 1000 Then
+            While line IsNot Nothing
+                dgv2.Rows.Add(My.Resources.hosts, line)
+                linecount += 1
+                If linecount = 1000 Then
                     dgv2.Rows.Add(My.Resources.hosts, ".")
                     dgv2.Rows.Add(My.Resources.hosts, ".")
                     dgv2.Rows.Add(My.Resources.hosts, "more lines....")
                     Exit While
                 End If
-                columns = sr.ReadLine
+                line = sr.ReadLine
             End While
             sr.Close()
         End If
@@ -129,19 +129,19 @@ Partial Public Class toolForm2
         If System.IO.File.Exists(path) Then
             dgv2.Rows.Add(My.Resources.hosts, path)
             dgv2.Rows(dgv2.Rows.Count - 1).DefaultCellStyle.BackColor = Color.LightPink
-            Dim getlines As Integer = 0
+            Dim linecount As Integer = 0
             Dim sr As New StreamReader(path)
-            Dim columns = sr.ReadLine
-            While columns IsNot Nothing
-                dgv2.Rows.Add(My.Resources.hosts, columns)
-                getlines += 1
-                If getlines = 1000 Then
+            Dim line = sr.ReadLine
+            While line IsNot Nothing
+                dgv2.Rows.Add(My.Resources.hosts, line)
+                linecount += 1
+                If linecount = 1000 Then
                     dgv2.Rows.Add(My.Resources.hosts, ".")
                     dgv2.Rows.Add(My.Resources.hosts, ".")
                     dgv2.Rows.Add(My.Resources.hosts, "more lines....")
                     Exit While
                 End If
-                columns = sr.ReadLine
+                line = sr.ReadLine
             End While
             sr.Close()
         End If
@@ -204,7 +204,6 @@ Partial Public Class toolForm2
                 imgpath = Regex.Replace(imgpath, "^syswow64", Environ("windir") & "\syswow64", RegexOptions.IgnoreCase)
                 imgpath = Regex.Replace(imgpath, "^\\systemroot", Environ("windir"), RegexOptions.IgnoreCase)
 
-                start = CStr(Microsoft.Win32.Registry.GetValue("HKEY_LOCAL_MACHINE\SYSTEM\CurrentControlSet\Services\" & x.ServiceName, "Start", "N.A"))
                 start = CStr(Microsoft.Win32.Registry.GetValue("HKEY_LOCAL_MACHINE\SYSTEM\CurrentControlSet\Services\" & x.ServiceName, "Start", "N.A"))
                 ' Start values 0 to 4 are shown by name. Any other value, including "N.A" for a
                 ' missing one, is shown as read.

@@ -42,29 +42,29 @@ Partial Public Class toolForm2
             Return
         End If
 
-        Dim bcolor As Integer = 0
-        Dim findro As Integer = 0
-        Dim templow As String = ""
-        ' As Form1's search: scanning bottom-up leaves bcolor at the topmost matching row, which is
+        Dim toprow As Integer = 0
+        Dim foundcount As Integer = 0
+        Dim rowtext As String = ""
+        ' As Form1's search: scanning bottom-up leaves toprow at the topmost matching row, which is
         ' scrolled into view. Matching is case-insensitive over every text column of the row.
         For r As Integer = dgv2.Rows.Count - 1 To 0 Step -1
-            templow = ""
+            rowtext = ""
             For c As Integer = 1 To dgv2.ColumnCount - 1
-                templow = templow & dgv2.Rows(r).Cells(c).Value & vbCrLf
+                rowtext = rowtext & dgv2.Rows(r).Cells(c).Value & vbCrLf
             Next
-            If LCase(templow).Contains(LCase(TextBox1.Text)) Then
+            If LCase(rowtext).Contains(LCase(TextBox1.Text)) Then
                 dgv2.Rows(r).Cells(0).Style.BackColor = Color.Violet
-                bcolor = r
-                findro = findro + 1
+                toprow = r
+                foundcount = foundcount + 1
             Else
                 dgv2.Rows(r).Cells(0).Style.BackColor = Color.White
             End If
         Next
-        If findro = 0 Then
+        If foundcount = 0 Then
             TextBox1.BackColor = Color.Gainsboro
         Else
             TextBox1.BackColor = Color.White
-            dgv2.FirstDisplayedScrollingRowIndex = bcolor
+            dgv2.FirstDisplayedScrollingRowIndex = toprow
         End If
     End Sub
 

@@ -25,8 +25,7 @@ Partial Public Class toolForm2
             If (e.Button = System.Windows.Forms.MouseButtons.Right) Then
                 Me.dgv2.CurrentCell = Me.dgv2(e.ColumnIndex, e.RowIndex)
             End If
-        Catch exception1 As System.Exception
-            Dim exception As System.Exception = exception1
+        Catch ex As System.Exception
         End Try
     End Sub
 
@@ -41,8 +40,7 @@ Partial Public Class toolForm2
             Next
             ' &H28 leaves a 40 pixel margin, so an 800 pixel wide form gives a 760 pixel grid.
             Me.dgv2.Width = (Me.Width - &H28)
-        Catch exception1 As System.Exception
-            Dim exception As System.Exception = exception1
+        Catch ex As System.Exception
         End Try
         ' Row 0 is fixed to end 10 pixels below Button15, so the button rows stay fully visible.
         ' Row 1, holding the grid, takes its natural size.
@@ -55,7 +53,6 @@ Partial Public Class toolForm2
     Private Sub toolForm2_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim str As String
         Dim btn As System.Windows.Forms.Button
-        Dim acolor As System.Drawing.Color
         dgv2.DoubleBuffered(True)
 
 
@@ -182,9 +179,8 @@ Partial Public Class toolForm2
     End Sub
 
     Public Shared Function iconnull() As Object
-        ' Returns the shell32 icon at the given index, typed as Object.
-        Dim atemp As System.Drawing.Icon = commonShared.ExtractIcon(Environ("WINDIR") & "\system32\shell32.dll", 109)
-        Return atemp
+        ' Returns shell32's icon 109, the placeholder for rows without an icon of their own.
+        Return commonShared.ExtractIcon(Environ("WINDIR") & "\system32\shell32.dll", 109)
     End Function
 
     ''' <summary>
@@ -198,8 +194,7 @@ Partial Public Class toolForm2
         Dim ticks As Long = (CLng(ft.dwHighDateTime) << 32) + (CLng(ft.dwLowDateTime) And &HFFFFFFFFL)
         Try
             result = DateTime.FromFileTime(ticks)
-        Catch exception1 As ArgumentOutOfRangeException
-            Dim exception As ArgumentOutOfRangeException = exception1
+        Catch ex As ArgumentOutOfRangeException
             result = DateTime.MaxValue
         End Try
         Return result
@@ -247,8 +242,7 @@ Partial Public Class toolForm2
         Dim ticks As Long = (CLng(ft.dwHighDateTime) << 32) + (CLng(ft.dwLowDateTime) And &HFFFFFFFFL)
         Try
             result = DateTime.FromFileTimeUtc(ticks)
-        Catch exception1 As ArgumentOutOfRangeException
-            Dim exception As ArgumentOutOfRangeException = exception1
+        Catch ex As ArgumentOutOfRangeException
             result = DateTime.MaxValue
         End Try
         Return result

@@ -30,13 +30,13 @@ Partial Public Class toolForm2
         If Not tdwidth.Length = tdtitle.Length Then
             MsgBox("error column")
         Else
-            For iCalser = 0 To tdwidth.Length - 1
-                dgv2.Columns.Add(iCalser, tdtitle(iCalser).ToString)
+            For c = 0 To tdwidth.Length - 1
+                dgv2.Columns.Add(c, tdtitle(c))
                 ' The index is offset by one because column 0 is the kept icon column. With Option
                 ' Strict Off the width string converts to a number. For example, a form 866 wide
                 ' gives 800 / 100 * 40 = 320 and 800 / 100 * 60 = 480.
-                dgv2.Columns(iCalser + 1).Width = ((Me.Width - 66) / 100 * tdwidth(iCalser).ToString)
-            Next iCalser
+                dgv2.Columns(c + 1).Width = ((Me.Width - 66) / 100 * tdwidth(c))
+            Next c
             ' Rows are cleared only after the columns are rebuilt, so every row added below has
             ' exactly icon, label and value cells.
             dgv2.Rows.Clear()
@@ -241,42 +241,42 @@ Partial Public Class toolForm2
             If Not key Is Nothing Then key.Close()
             key = My.Computer.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Internet Settings\Connections", False)
             If Not key Is Nothing Then
-                Dim Value3() As Byte = key.GetValue("DefaultConnectionSettings")
-                If Not Value3 Is Nothing Then
+                Dim connectionSettings() As Byte = key.GetValue("DefaultConnectionSettings")
+                If Not connectionSettings Is Nothing Then
                     ' Byte 8 is converted to its hex text, which uses upper-case letters, so "B",
                     ' "D" and "F" can match. Read as bits, the branches give 8 for auto-detect, 4
                     ' for the script and 2 for the proxy, and every recognised value has 1 set.
                     ' For example, B = 8 + 2 + 1 means detect and proxy. Any value outside the
                     ' eight listed gives three Unknown rows.
-                    If Hex(Value3(8).ToString) = "1" Then
+                    If Hex(connectionSettings(8)) = "1" Then
                         dgv2.Rows.Add(result, " - Automatically detect settings", "False")
                         dgv2.Rows.Add(result, " - Use automatic configuration script", "False")
                         dgv2.Rows.Add(result, " - Use a proxy server for your LAN", "False")
-                    ElseIf Hex(Value3(8).ToString) = "9" Then
+                    ElseIf Hex(connectionSettings(8)) = "9" Then
                         dgv2.Rows.Add(result, " - Automatically detect settings", "True")
                         dgv2.Rows.Add(result, " - Use automatic configuration script", "False")
                         dgv2.Rows.Add(result, " - Use a proxy server for your LAN", "False")
-                    ElseIf Hex(Value3(8).ToString) = "3" Then
+                    ElseIf Hex(connectionSettings(8)) = "3" Then
                         dgv2.Rows.Add(result, " - Automatically detect settings", "False")
                         dgv2.Rows.Add(result, " - Use automatic configuration script", "False")
                         dgv2.Rows.Add(result, " - Use a proxy server for your LAN", "True")
-                    ElseIf Hex(Value3(8).ToString) = "B" Then
+                    ElseIf Hex(connectionSettings(8)) = "B" Then
                         dgv2.Rows.Add(result, " - Automatically detect settings", "True")
                         dgv2.Rows.Add(result, " - Use automatic configuration script", "False")
                         dgv2.Rows.Add(result, " - Use a proxy server for your LAN", "True")
-                    ElseIf Hex(Value3(8).ToString) = "5" Then
+                    ElseIf Hex(connectionSettings(8)) = "5" Then
                         dgv2.Rows.Add(result, " - Automatically detect settings", "False")
                         dgv2.Rows.Add(result, " - Use automatic configuration script", "True")
                         dgv2.Rows.Add(result, " - Use a proxy server for your LAN", "False")
-                    ElseIf Hex(Value3(8).ToString) = "D" Then
+                    ElseIf Hex(connectionSettings(8)) = "D" Then
                         dgv2.Rows.Add(result, " - Automatically detect settings", "True")
                         dgv2.Rows.Add(result, " - Use automatic configuration script", "True")
                         dgv2.Rows.Add(result, " - Use a proxy server for your LAN", "False")
-                    ElseIf Hex(Value3(8).ToString) = "7" Then
+                    ElseIf Hex(connectionSettings(8)) = "7" Then
                         dgv2.Rows.Add(result, " - Automatically detect settings", "False")
                         dgv2.Rows.Add(result, " - Use automatic configuration script", "True")
                         dgv2.Rows.Add(result, " - Use a proxy server for your LAN", "True")
-                    ElseIf Hex(Value3(8).ToString) = "F" Then
+                    ElseIf Hex(connectionSettings(8)) = "F" Then
                         dgv2.Rows.Add(result, " - Automatically detect settings", "True")
                         dgv2.Rows.Add(result, " - Use automatic configuration script", "True")
                         dgv2.Rows.Add(result, " - Use a proxy server for your LAN", "True")
@@ -292,9 +292,9 @@ Partial Public Class toolForm2
             key = My.Computer.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Internet Explorer\Main", False)
             If Not key Is Nothing Then
                 ' The multi-string value arrives as an array, and each page gets its own row.
-                Dim Value3() As Object = key.GetValue("Secondary Start Pages")
-                If Not Value3 Is Nothing Then
-                    For Each startPage In Value3
+                Dim startPages() As Object = key.GetValue("Secondary Start Pages")
+                If Not startPages Is Nothing Then
+                    For Each startPage In startPages
                         Dim startPageUrl As String = startPage
                         dgv2.Rows.Add(result, " - Secondary Start Pages", startPageUrl)
                     Next
@@ -416,15 +416,15 @@ Partial Public Class toolForm2
             Dim strRegPath As String = "SYSTEM\CurrentControlSet\services\Tcpip\Parameters\Interfaces"
             Dim nics() As NetworkInterface = NetworkInterface.GetAllNetworkInterfaces()
 
-            For Each objnic As NetworkInterface In nics
+            For Each nic As NetworkInterface In nics
 
                 Dim nicGUID, nicdesc As String
                 nicdesc = ""
-                nicGUID = objnic.Id
-                nicdesc = objnic.Description
+                nicGUID = nic.Id
+                nicdesc = nic.Description
 
                 ' Loopback adapters and adapters with an empty description are skipped.
-                If objnic.NetworkInterfaceType <> NetworkInterfaceType.Loopback Then
+                If nic.NetworkInterfaceType <> NetworkInterfaceType.Loopback Then
                     If nicdesc.Length > 0 Then
                         ' The key is opened only to test that it exists. An adapter without a key
                         ' here gets no row, and the values are read through rvkvalue_hklm using
@@ -435,15 +435,15 @@ Partial Public Class toolForm2
                             Dim ipaddress As String = rvkvalue_hklm(strRegPath & "\" & nicGUID, "IPAddress")
                             Dim subnetmask As String = rvkvalue_hklm(strRegPath & "\" & nicGUID, "subnetmask")
                             Dim gateway As String = rvkvalue_hklm(strRegPath & "\" & nicGUID, "DefaultGateway")
-                            Dim namesever As String = rvkvalue_hklm(strRegPath & "\" & nicGUID, "NameServer")
+                            Dim nameserver As String = rvkvalue_hklm(strRegPath & "\" & nicGUID, "NameServer")
 
                             ' The four values are joined with " .. " in the order address, mask,
                             ' gateway and name server.
-                            dgv2.Rows.Add(image, "NIC # " & nicdesc, ipaddress & " .. " & subnetmask & " .. " & gateway & " .. " & namesever)
+                            dgv2.Rows.Add(image, "NIC # " & nicdesc, ipaddress & " .. " & subnetmask & " .. " & gateway & " .. " & nameserver)
                         End If
                     End If
                 End If
-            Next objnic
+            Next nic
             If Not key Is Nothing Then key.Close()
 
             ' Clearing the selection means no row starts highlighted after the grid is filled.

@@ -32,7 +32,7 @@ Partial Public Class toolForm2
 				dgv2.Columns(c + 1).Width = (Me.Width - 66) / 100 * tdwidth(c).ToString
 			Next
 			dgv2.Rows.Clear()
-			Dim tipe As String = ""
+			Dim zoneType As String = ""
 			Dim lst As New List(Of String)
 			listallsubkeys(lst, "Software\Microsoft\Windows\CurrentVersion\Internet Settings\ZoneMap\Domains")
 			Dim s1 As String = ""
@@ -52,13 +52,13 @@ Partial Public Class toolForm2
 				End If
 				' Only 2 and 4 are given a label and an icon here; other zones get none.
 				If rval = "2" Then
-					tipe = "Trust"
+					zoneType = "Trust"
 					result = ExtractIcon(Environ("WINDIR") & "\system32\shell32.dll", 13)
 				ElseIf rval = "4" Then
-					tipe = "Deny"
+					zoneType = "Deny"
 					result = iconnull()
 				Else
-					tipe = ""
+					zoneType = ""
 					result = iconnull()
 				End If
 				If rval.ToString.Length > 0 Then
@@ -70,7 +70,7 @@ Partial Public Class toolForm2
 					s2 = Regex.Replace(s2, "\\.*", "")
 					s2 = StrReverse(s2)
 					If s1 = s2 Then s2 = ""
-					dgv2.Rows.Add(result, s1, s2, tipe, "HKCU\Software\Microsoft\Windows\CurrentVersion\Internet Settings\ZoneMap\Domains\" & s)
+					dgv2.Rows.Add(result, s1, s2, zoneType, "HKCU\Software\Microsoft\Windows\CurrentVersion\Internet Settings\ZoneMap\Domains\" & s)
 				Else
 					result = iconnull()
 					dgv2.Rows.Add(result, "(Empty)", "(Empty)", "(Empty)", "HKCU\Software\Microsoft\Windows\CurrentVersion\Internet Settings\ZoneMap\Domains\" & s)
@@ -113,11 +113,11 @@ Partial Public Class toolForm2
 	End Sub
 	Private Sub Button11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button11.Click
 		' The grid is filled before the button colour and form title change. Sender must be a
-		' Button, or col.Text fails.
+		' Button, or btn.Text fails.
 		zonemaplist()
-		Dim col As Button = TryCast(sender, Button)
-		colorset(col)
-		Me.Text = col.Text
+		Dim btn As Button = TryCast(sender, Button)
+		colorset(btn)
+		Me.Text = btn.Text
 		dgv2.ContextMenuStrip = reg_menu
 	End Sub
 
@@ -141,24 +141,23 @@ Partial Public Class toolForm2
 			Catch ex As Exception
 				result = iconnull()
 			End Try
-			Dim j1 As String = ""
+			Dim regpath As String = ""
 			Dim regkey As RegistryKey
 			Dim sk As RegistryKey
 			Dim keyname As String
-			Dim k As String
 			Dim v As String
 			' The native, Wow6432Node and ControlPanel roots are read in turn into one grid, so
 			' the same key name can appear more than once.
-			j1 = "SOFTWARE\Microsoft\Windows\CurrentVersion\Explorer\Desktop\NameSpace"
-			regkey = My.Computer.Registry.LocalMachine.OpenSubKey(j1, False)
+			regpath = "SOFTWARE\Microsoft\Windows\CurrentVersion\Explorer\Desktop\NameSpace"
+			regkey = My.Computer.Registry.LocalMachine.OpenSubKey(regpath, False)
 			If Not regkey Is Nothing Then
 				Dim lst() As String = regkey.GetSubKeyNames()
 				For Each keyname In lst
-					sk = My.Computer.Registry.LocalMachine.OpenSubKey(j1 & "\" & keyname, False)
+					sk = My.Computer.Registry.LocalMachine.OpenSubKey(regpath & "\" & keyname, False)
 					Try
 						' If sk is Nothing this call throws, and the catch skips that entry.
 						v = sk.GetValue("", "")
-						dgv2.Rows.Add(result, keyname, v, "HKLM\" & j1 & "\" & keyname)
+						dgv2.Rows.Add(result, keyname, v, "HKLM\" & regpath & "\" & keyname)
 					Catch ex As Exception
 					End Try
 					If Not sk Is Nothing Then sk.Close()
@@ -166,32 +165,31 @@ Partial Public Class toolForm2
 				regkey.Close()
 			End If
 			keyname = ""
-			k = ""
 			v = ""
-			j1 = "SOFTWARE\Wow6432Node\Microsoft\Windows\CurrentVersion\Explorer\Desktop\NameSpace"
-			regkey = My.Computer.Registry.LocalMachine.OpenSubKey(j1, False)
+			regpath = "SOFTWARE\Wow6432Node\Microsoft\Windows\CurrentVersion\Explorer\Desktop\NameSpace"
+			regkey = My.Computer.Registry.LocalMachine.OpenSubKey(regpath, False)
 			If Not regkey Is Nothing Then
 				Dim lst() As String = regkey.GetSubKeyNames()
 				For Each keyname In lst
-					sk = My.Computer.Registry.LocalMachine.OpenSubKey(j1 & "\" & keyname, False)
+					sk = My.Computer.Registry.LocalMachine.OpenSubKey(regpath & "\" & keyname, False)
 					Try
 						v = sk.GetValue("", "")
-						dgv2.Rows.Add(result, keyname, v, "HKLM\" & j1 & "\" & keyname)
+						dgv2.Rows.Add(result, keyname, v, "HKLM\" & regpath & "\" & keyname)
 					Catch ex As Exception
 					End Try
 					If Not sk Is Nothing Then sk.Close()
 				Next
 				regkey.Close()
 			End If
-			j1 = "SOFTWARE\Microsoft\Windows\CurrentVersion\Explorer\ControlPanel\NameSpace"
-			regkey = My.Computer.Registry.LocalMachine.OpenSubKey(j1, False)
+			regpath = "SOFTWARE\Microsoft\Windows\CurrentVersion\Explorer\ControlPanel\NameSpace"
+			regkey = My.Computer.Registry.LocalMachine.OpenSubKey(regpath, False)
 			If Not regkey Is Nothing Then
 				Dim lst() As String = regkey.GetSubKeyNames()
 				For Each keyname In lst
-					sk = My.Computer.Registry.LocalMachine.OpenSubKey(j1 & "\" & keyname, False)
+					sk = My.Computer.Registry.LocalMachine.OpenSubKey(regpath & "\" & keyname, False)
 					Try
 						v = sk.GetValue("", "")
-						dgv2.Rows.Add(result, keyname, v, "HKLM\" & j1 & "\" & keyname)
+						dgv2.Rows.Add(result, keyname, v, "HKLM\" & regpath & "\" & keyname)
 					Catch ex As Exception
 					End Try
 					If Not sk Is Nothing Then sk.Close()
@@ -205,9 +203,9 @@ Partial Public Class toolForm2
 
 	Private Sub Button12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button12.Click
 		namespacelist()
-		Dim col As Button = TryCast(sender, Button)
-		colorset(col)
-		Me.Text = col.Text
+		Dim btn As Button = TryCast(sender, Button)
+		colorset(btn)
+		Me.Text = btn.Text
 		dgv2.ContextMenuStrip = reg_menu
 	End Sub
 
@@ -261,9 +259,9 @@ Partial Public Class toolForm2
 
 	Private Sub Button07_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
 		sharedllslist()
-		Dim col As Button = TryCast(sender, Button)
-		colorset(col)
-		Me.Text = col.Text
+		Dim btn As Button = TryCast(sender, Button)
+		colorset(btn)
+		Me.Text = btn.Text
 		dgv2.ContextMenuStrip = reg_menu
 	End Sub
 
@@ -307,16 +305,16 @@ Partial Public Class toolForm2
 			Next
 			' The grid is left unsorted, because each module row must stay directly beneath its
 			' aqua process row.
-			Dim is_access_deny As String = ""
+			Dim exePath As String = ""
 			For i As Integer = 0 To dgv2.Rows.Count - 1
-				is_access_deny = dgv2.Rows(i).Cells(1).Value
+				exePath = dgv2.Rows(i).Cells(1).Value
 				' Drops the "(PID:n)" suffix so a process row yields its executable path. Module
 				' rows still begin with " - ", so they do not match a file and keep the generic
 				' icon.
-				is_access_deny = Regex.Replace(is_access_deny, "\(PID:.*\)", "")
+				exePath = Regex.Replace(exePath, "\(PID:.*\)", "")
 				Try
-					If System.IO.File.Exists(is_access_deny) Then
-						result = System.Drawing.Icon.ExtractAssociatedIcon(is_access_deny)
+					If System.IO.File.Exists(exePath) Then
+						result = System.Drawing.Icon.ExtractAssociatedIcon(exePath)
 						dgv2.Rows(i).Cells(0).Value = result
 					End If
 				Catch ex As Exception
@@ -329,9 +327,9 @@ Partial Public Class toolForm2
 
 	Private Sub Button13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
 		loaddll()
-		Dim col As Button = TryCast(sender, Button)
-		colorset(col)
-		Me.Text = col.Text
+		Dim btn As Button = TryCast(sender, Button)
+		colorset(btn)
+		Me.Text = btn.Text
 		dgv2.ContextMenuStrip = reg_menu
 	End Sub
 
@@ -351,7 +349,6 @@ Partial Public Class toolForm2
 			Next
 			dgv2.Rows.Clear()
 
-			Dim j1 As String = ""
 			result = ExtractIcon(Environ("WINDIR") & "\system32\shell32.dll", 39)
 
 			Dim regkey0, regkey1, regkey2, regkey3 As RegistryKey
@@ -362,14 +359,14 @@ Partial Public Class toolForm2
 					' A class is listed only if it is registered under this component category.
 					' The class default value gives the name, and InprocServer32 gives the file
 					' path.
-					regkey1 = My.Computer.Registry.ClassesRoot.OpenSubKey("CLSID" & "\" & item & "\Implemented Categories\{00021492-0000-0000-C000-000000000046}", False) 'cek banding
+					regkey1 = My.Computer.Registry.ClassesRoot.OpenSubKey("CLSID" & "\" & item & "\Implemented Categories\{00021492-0000-0000-C000-000000000046}", False)
 					If Not regkey1 Is Nothing Then
 						regkey2 = My.Computer.Registry.ClassesRoot.OpenSubKey("CLSID" & "\" & item, False)
-						Dim toolbarnamex As String = regkey2.GetValue("")
+						Dim toolbarname As String = regkey2.GetValue("")
 						regkey3 = My.Computer.Registry.ClassesRoot.OpenSubKey("CLSID" & "\" & item & "\InprocServer32", False)
-						Dim toolbarpathx As String = "N.A"
-						If Not regkey3 Is Nothing Then toolbarpathx = regkey3.GetValue("")
-						dgv2.Rows.Add(result, toolbarnamex, toolbarpathx, "HKCR\CLSID\" & item)
+						Dim toolbarpath As String = "N.A"
+						If Not regkey3 Is Nothing Then toolbarpath = regkey3.GetValue("")
+						dgv2.Rows.Add(result, toolbarname, toolbarpath, "HKCR\CLSID\" & item)
 						regkey1.Close()
 						regkey2.Close()
 						If Not regkey3 Is Nothing Then regkey3.Close()
@@ -384,9 +381,9 @@ Partial Public Class toolForm2
 
 	Private Sub Button06_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button06.Click
 		taskbartoolbar()
-		Dim col As Button = TryCast(sender, Button)
-		colorset(col)
-		Me.Text = col.Text
+		Dim btn As Button = TryCast(sender, Button)
+		colorset(btn)
+		Me.Text = btn.Text
 		dgv2.ContextMenuStrip = reg_menu
 	End Sub
 

@@ -21,13 +21,13 @@ Partial Public Class Form1
         ' sections 14, 20 and 21 and adds one checked "[NN-NOTHING]**[PASS]" row per section that
         ' had rows. Repeating it changes nothing.
         If TextBox1.Text = """?" Then
-            Dim neon as boolean
+            Dim hasnothingrow as boolean
             For r as integer = 0 To dgv.Rows.Count - 1
                 If dgv.Rows(r).Cells(2).Value.ToString.Contains("-NOTHING") Then
-                    neon = True
+                    hasnothingrow = True
                 End If
             Next
-            If Not neon Then
+            If Not hasnothingrow Then
                 Dim sect14 as boolean = False
                 Dim sect20 as boolean = False
                 Dim sect21 as boolean = False
@@ -79,13 +79,13 @@ Partial Public Class Form1
             System.Text.RegularExpressions.Regex.Match(TextBox1.Text, """(.*)(on|off)")
             If match.Success Then
                 Dim txt As String = match.Groups(1).Value
-                Dim backcolor, forecolor As System.Drawing.Color
+                Dim cellcolor As System.Drawing.Color
                 Dim bool As Boolean
                 If match.Groups(2).Value = "on" Then
                     bool = True
-                    forecolor = Color.Blue
+                    cellcolor = Color.Blue
                 Else
-                    forecolor = Color.Red
+                    cellcolor = Color.Red
                     bool = False
                 End If
                 If txt = "00" Then
@@ -93,7 +93,7 @@ Partial Public Class Form1
                         Dim match2 As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(CStr(dgv.Rows(r).Cells(2).Value), "\[" & txt & "-")
 
                         If match2.Success Then
-                            dgv.Rows(r).Cells(0).Style.BackColor = forecolor
+                            dgv.Rows(r).Cells(0).Style.BackColor = cellcolor
                             dgv.Rows(r).Cells(0).Value = bool
                         End If
                     Next
@@ -103,33 +103,33 @@ Partial Public Class Form1
             TextBox1.BackColor = Color.Aqua
         Else
 
-            Dim bcolor As Integer = 0
-            Dim findro As Integer = 0
-            Dim templow As String = ""
+            Dim toprow As Integer = 0
+            Dim foundcount As Integer = 0
+            Dim rowtext As String = ""
             Dim matchlist As New List(Of String)
-            ' Scanning bottom-up leaves bcolor at the topmost matching row, which is scrolled into
+            ' Scanning bottom-up leaves toprow at the topmost matching row, which is scrolled into
             ' view. Matching is case-insensitive over the name and path columns joined by a line
             ' break.
             For r As Integer = dgv.Rows.Count - 1 To 0 Step -1
-                templow = lcase(dgv.Rows(r).Cells(2).Value & vbcrlf & dgv.Rows(r).Cells(3).Value).ToString
-                If templow.Contains(lcase(TextBox1.Text)) Then
+                rowtext = lcase(dgv.Rows(r).Cells(2).Value & vbcrlf & dgv.Rows(r).Cells(3).Value)
+                If rowtext.Contains(lcase(TextBox1.Text)) Then
 
                     matchlist.Add(dgv.Rows(r).Cells(2).Value & " -/- " & dgv.Rows(r).Cells(3).Value)
 
                     dgv.Rows(r).Cells(0).Style.BackColor = Color.Violet
-                    bcolor = r
-                    findro = findro + 1
+                    toprow = r
+                    foundcount = foundcount + 1
                 Else
                     dgv.Rows(r).Cells(0).Style.BackColor = Color.White
                 End If
             Next
-            If findro = 0 Then
+            If foundcount = 0 Then
                 TextBox1.BackColor = Color.Gainsboro
             Else
                 TextBox1.BackColor = Color.White
-                dgv.FirstDisplayedScrollingRowIndex = bcolor
+                dgv.FirstDisplayedScrollingRowIndex = toprow
             End If
-            RichTextBox1.Text = etc_press_r & " " & etc_count_n & " : " & findro
+            RichTextBox1.Text = etc_press_r & " " & etc_count_n & " : " & foundcount
             If matchlist.Count > 0 Then
                 matchlist.Sort()
                 RichTextBox1.Text = RichTextBox1.Text & vbCrLf & vbCrLf & String.Join(vbCrLf, matchlist.ToArray)
@@ -361,7 +361,7 @@ Partial Public Class Form1
         Else
             Me.Text = Me.Text & " - Localization Resource file not exists.(\lang\" & System.Globalization.CultureInfo.CurrentCulture.Name & ".ini)" & Regex.Replace(sectionver, ".*/", " -")
         End If
-        mitext = Text
+        titletext = Text
         ' Set after reading the file so the countdown starts from the localized text.
         LinkLabel1.Text = etc_quick_m
     End Sub

@@ -90,14 +90,14 @@ Partial Public Class Form1
             Dim sw1 = Stopwatch.StartNew
             Call filecreate()
             sw1.Stop()
-            Dim xr3 As Integer = sw1.ElapsedMilliseconds
+            Dim elapsedms As Integer = sw1.ElapsedMilliseconds
             Me.Activate()
             Me.TextBox1.Select()
             selchk = True
-            RichTextBox1.Text += " / Execution Time : " & (xr3 / 1000)
+            RichTextBox1.Text += " / Execution Time : " & (elapsedms / 1000)
             ' Integer division drops the fraction. For 2500 ms the text shows 2.5 but elapsedtxt
             ' is 2.
-            elapsedtxt = xr3 \ 1000
+            elapsedtxt = elapsedms \ 1000
 
         End If
     End Sub

@@ -120,7 +120,7 @@ Partial Public Class Form1
         Catch ex As Exception
         End Try
 
-        Dim wowx86 As Integer = Marshal.SizeOf(GetType(IntPtr)) * 8
+        Dim processbits As Integer = Marshal.SizeOf(GetType(IntPtr)) * 8
         Dim schtasks As String = Environ("windir") & "\System32\schtasks.exe"
         Dim lastrun As New List(Of String)
         Dim stage As String = ""
@@ -233,7 +233,7 @@ Partial Public Class Form1
                         ' A 64-bit process sees the 32-bit view under Wow6432Node, so both are set.
                         Dim views As New List(Of String)
                         views.Add("HKLM\SOFTWARE\Microsoft\Windows NT\CurrentVersion\")
-                        If wowx86 = 64 Then views.Add("HKLM\SOFTWARE\Wow6432Node\Microsoft\Windows NT\CurrentVersion\")
+                        If processbits = 64 Then views.Add("HKLM\SOFTWARE\Wow6432Node\Microsoft\Windows NT\CurrentVersion\")
                         For Each k As String In views
                             If sec = "40" Then
                                 regsetvalue(sec, k & "Winlogon", "Shell", "explorer.exe", RegistryValueKind.String)

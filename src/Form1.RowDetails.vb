@@ -289,7 +289,7 @@ Partial Public Class Form1
         dotint = dotint + 1
         ' The title cycles from 1 to 40 dots, then starts again at 1.
         If dotint > 40 Then dotint = 1
-        Text = mitext & " " & StrDup(dotint, ".")
+        Text = titletext & " " & StrDup(dotint, ".")
     End Sub
 
     Private Sub BackgroundWorker1_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted

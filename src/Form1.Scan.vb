@@ -16,7 +16,7 @@ Partial Public Class Form1
         ' Pointer size in bits: 8 bytes × 8 = 64 in a 64-bit process and 4 × 8 = 32 otherwise. It
         ' reflects the process, not Windows, so a 32-bit build on 64-bit Windows takes the 32-bit
         ' branches at the Winlogon and AppInit_DLLs checks.
-        Dim wowx86 As Integer = Marshal.SizeOf(GetType(IntPtr)) * 8
+        Dim processbits As Integer = Marshal.SizeOf(GetType(IntPtr)) * 8
         Dim list20_arrayoutput As New List(Of String)
         Dim aq As New List(Of String)
         Dim errorlist As New List(Of String)
@@ -1278,7 +1278,7 @@ Partial Public Class Form1
             If regkey_local IsNot Nothing Then
                 ext95_shell = regkey_local.GetValue("Shell", "N.A")
                 ext95_userinit = regkey_local.GetValue("Userinit", "N.A")
-                If wowx86 = 64 Then 'os x64 
+                If processbits = 64 Then ' 64-bit process
                     regkey_local6432 = Registry.LocalMachine.OpenSubKey("SOFTWARE\Wow6432Node\Microsoft\Windows NT\CurrentVersion\Winlogon", False)
                     If regkey_local6432 IsNot Nothing Then
                         ext95_shell += " " & regkey_local6432.GetValue("Shell", "N.A")
@@ -1300,7 +1300,7 @@ Partial Public Class Form1
         '41  AppInit_DLLs
         '####################################################################################    
         Try
-            If wowx86 = 64 Then 'os x64 
+            If processbits = 64 Then ' 64-bit process
                 Dim ext114_x64 As String = Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows NT\CurrentVersion\Windows", "AppInit_DLLs", Nothing)
                 Dim ext114_x86 As String = Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Wow6432Node\Microsoft\Windows NT\CurrentVersion\Windows", "AppInit_DLLs", Nothing)
                 dgv.Rows.Add(False, My.Resources.regedit, "[41-APPINIT]**[DEFAULT]", "AppInit_DLLs : " & ext114_x64 & " / (AppInit_DLLs x86) : " & ext114_x86)

@@ -41,7 +41,7 @@ Partial Public Class Form1
     Private Const SM_CLEANBOOT As Long = 67
     Private Declare Function GetSystemMetrics Lib "user32" Alias "GetSystemMetrics" (ByVal nIndex As Integer) As Integer
     Private dotint As Integer = 1
-    Private mitext As String = ""
+    Private titletext As String = ""
 #End Region
 
     Public Sub New()

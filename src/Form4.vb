@@ -34,14 +34,14 @@ Public Class Form4
         End If
 
         Dim myScreen As Screen = Screen.FromPoint(Windows.Forms.Cursor.Position)
-        Dim centralX As Integer = Form1.Right
-        Dim centralY As Integer = Form1.Bottom
+        Dim rightX As Integer = Form1.Right
+        Dim bottomY As Integer = Form1.Bottom
 
-        If Form1.Right > myScreen.WorkingArea.Right Then centralX = myScreen.WorkingArea.Right
-        If Form1.Bottom > myScreen.WorkingArea.Bottom Then centralY = myScreen.WorkingArea.Bottom
+        If Form1.Right > myScreen.WorkingArea.Right Then rightX = myScreen.WorkingArea.Right
+        If Form1.Bottom > myScreen.WorkingArea.Bottom Then bottomY = myScreen.WorkingArea.Bottom
         ' Puts the dialog's lower-right corner 11 pixels inside Form1's, clamped to the working
         ' area of the screen under the cursor.
-        Me.Location = New Point(centralX - Me.Width - 11, centralY - Me.Height - 11)
+        Me.Location = New Point(rightX - Me.Width - 11, bottomY - Me.Height - 11)
 
     End Sub
 

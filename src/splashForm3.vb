@@ -4,7 +4,7 @@
 ''' </summary>
 Public Class splashForm3
 
-    Dim chkstart As Boolean = False
+    Dim eraserstarted As Boolean = False
     Private clrs As New List(Of Color)
 
     ''' <summary>
@@ -18,16 +18,16 @@ Public Class splashForm3
         If IO.File.Exists(Form1.alkTxtPath) Then
             alk = Color.LightPink
         End If
-        Dim skiproy As New Pen(alk, 15)
+        Dim framepen As New Pen(alk, 15)
         Dim rect As New Rectangle(0, 0, Width, Height)
         Dim reg As New Region(rect)
 
         mgraphics.SetClip(reg, Drawing2D.CombineMode.Replace)
         mgraphics.ResetClip()
 
-        mgraphics.DrawRectangle(skiproy, rect)
+        mgraphics.DrawRectangle(framepen, rect)
         reg.Dispose()
-        skiproy.Dispose()
+        framepen.Dispose()
         mgraphics.Dispose()
     End Sub
 
@@ -126,10 +126,10 @@ Public Class splashForm3
         ' btn3 starts once btn1 passes 100 px and never stops after that, so the white eraser
         ' trails the fill by about 100 px.
         If btn1.Width > 100 Then
-            chkstart = True
+            eraserstarted = True
         End If
 
-        If chkstart Then
+        If eraserstarted Then
             btn3.Width += 1
         End If
     End Sub

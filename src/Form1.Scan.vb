@@ -82,7 +82,7 @@ Partial Public Class Form1
                     regRun_value = regRun_key.GetValue(regRun_name)
                     ' An empty value name is the key's (Default) value. It is listed as "(Empty
                     ' Name)" with a pink name cell.
-                    If regRun_name.ToString.Length = 0 Then
+                    If regRun_name.Length = 0 Then
                         dgv.Rows.Add(True, ProcessIcon, "[01-HKCUREG]**(Empty Name)", regRun_value)
                         dgv.Rows(dgv.Rows.Count - 1).Cells(2).Style.BackColor = Color.Pink
                     Else
@@ -105,7 +105,7 @@ Partial Public Class Form1
                     Dim regRun_name As String = arrNames(i)
                     Dim regRun_value As String
                     regRun_value = regRun_key.GetValue(regRun_name)
-                    If regRun_name.ToString.Length = 0 Then
+                    If regRun_name.Length = 0 Then
                         dgv.Rows.Add(True, ProcessIcon, "[02-HKLMREG]**(Empty Name)", regRun_value)
                         dgv.Rows(dgv.Rows.Count - 1).Cells(2).Style.BackColor = Color.Pink
                     Else
@@ -129,7 +129,7 @@ Partial Public Class Form1
                     Dim regRun_name As String = arrNames(i)
                     Dim regRun_value As String
                     regRun_value = regRun_key.GetValue(regRun_name)
-                    If regRun_name.ToString.Length = 0 Then
+                    If regRun_name.Length = 0 Then
                         dgv.Rows.Add(True, ProcessIcon, "[02-HKLMREG]**(Empty Name)", regRun_value)
                         dgv.Rows(dgv.Rows.Count - 1).Cells(2).Style.BackColor = Color.Pink
                     Else
@@ -152,7 +152,7 @@ Partial Public Class Form1
                     Dim regRun_name As String = arrNames(i)
                     Dim regRun_value As String
                     regRun_value = regRun_key.GetValue(regRun_name)
-                    If regRun_name.ToString.Length = 0 Then
+                    If regRun_name.Length = 0 Then
                         dgv.Rows.Add(True, ProcessIcon, "[26-RUNONCE]**(Empty Name)", regRun_value)
                         dgv.Rows(dgv.Rows.Count - 1).Cells(2).Style.BackColor = Color.Pink
                     Else
@@ -174,7 +174,7 @@ Partial Public Class Form1
                     Dim regRun_name As String = arrNames(i)
                     Dim regRun_value As String
                     regRun_value = regRun_key.GetValue(regRun_name)
-                    If regRun_name.ToString.Length = 0 Then
+                    If regRun_name.Length = 0 Then
                         dgv.Rows.Add(True, ProcessIcon, "[27-RUNONCE]**(Empty Name)", regRun_value)
                         dgv.Rows(dgv.Rows.Count - 1).Cells(2).Style.BackColor = Color.Pink
                     Else
@@ -198,7 +198,7 @@ Partial Public Class Form1
                     Dim regRun_name As String = arrNames(i)
                     Dim regRun_value As String
                     regRun_value = regRun_key.GetValue(regRun_name)
-                    If regRun_name.ToString.Length = 0 Then
+                    If regRun_name.Length = 0 Then
                         dgv.Rows.Add(True, ProcessIcon, "[28-RUNONCE]**(Empty Name)", regRun_value)
                         dgv.Rows(dgv.Rows.Count - 1).Cells(2).Style.BackColor = Color.Pink
                     Else
@@ -674,7 +674,7 @@ Partial Public Class Form1
                     Dim regRun_name As String = arrNames(i)
                     Dim regRun_value As String
                     regRun_value = regRun_key.GetValue(regRun_name)
-                    If regRun_name.ToString.Length = 0 Then
+                    If regRun_name.Length = 0 Then
                         dgv.Rows.Add(True, ProcessIcon, "[08-POLICYS]**(Empty Name)", regRun_value)
                         dgv.Rows(dgv.Rows.Count - 1).Cells(2).Style.BackColor = Color.Pink
                     Else
@@ -696,7 +696,7 @@ Partial Public Class Form1
                     Dim regRun_name As String = arrNames(i)
                     Dim regRun_value As String
                     regRun_value = regRun_key.GetValue(regRun_name)
-                    If regRun_name.ToString.Length = 0 Then
+                    If regRun_name.Length = 0 Then
                         dgv.Rows.Add(True, ProcessIcon, "[08-POLICYS]**(Empty Name)", regRun_value)
                         dgv.Rows(dgv.Rows.Count - 1).Cells(2).Style.BackColor = Color.Pink
                     Else
@@ -835,10 +835,10 @@ Partial Public Class Form1
                     ' The first non-empty value of Exec, script and ButtonText becomes the row's
                     ' path.
                     text3 = regkey_local.GetValue("Exec", "")
-                    If text3.ToString.Length = 0 Then
+                    If text3.Length = 0 Then
                         text3 = regkey_local.GetValue("script", "")
                     End If
-                    If text3.ToString.Length = 0 Then
+                    If text3.Length = 0 Then
                         text3 = regkey_local.GetValue("ButtonText", "")
                     End If
                     dgv.Rows.Add(True, My.Resources.iexplore, "[18-EXTRABT]**" & t, text3)
@@ -858,10 +858,10 @@ Partial Public Class Form1
 
                     regkey_local6432 = Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\Internet Explorer\Extensions\" & t, False)
                     text3 = regkey_local6432.GetValue("Exec", "")
-                    If text3.ToString.Length = 0 Then
+                    If text3.Length = 0 Then
                         text3 = regkey_local6432.GetValue("script", "")
                     End If
-                    If text3.ToString.Length = 0 Then
+                    If text3.Length = 0 Then
                         text3 = regkey_local6432.GetValue("ButtonText", "")
                     End If
                     dgv.Rows.Add(True, My.Resources.iexplore, "[18-EXTRABT]**" & t, text3)
@@ -884,10 +884,10 @@ Partial Public Class Form1
                     ' above, one failure abandons the rest of that key.
                     Try
                         text3 = regkey_current.GetValue("Exec", "")
-                        If text3.ToString.Length = 0 Then
+                        If text3.Length = 0 Then
                             text3 = regkey_current.GetValue("script", "")
                         End If
-                        If text3.ToString.Length = 0 Then
+                        If text3.Length = 0 Then
                             text3 = regkey_current.GetValue("ButtonText", "")
                         End If
                         dgv.Rows.Add(True, My.Resources.iexplore, "[18-EXTRABT]**" & t, text3)
@@ -922,7 +922,7 @@ Partial Public Class Form1
         list20_arrayoutput.Add("Folder\shell")
         list20_arrayoutput.Add("Wow6432Node\CLSID\{645FF040-5081-101B-9F08-00AA002F954E}\shell")
         Dim ext35_GUID As String = ""
-        Dim ext35_clsid As String = ""
+        Dim ext35_dllpath As String = ""
 
         For Each t2 As String In list20_arrayoutput
 
@@ -1021,16 +1021,16 @@ Partial Public Class Form1
                                 ' "N.A". A key without a default value shows "N.A" too.
                                 regKeyNoEx35 = Registry.ClassesRoot.OpenSubKey("CLSID\" & ext35_GUID & "\InProcServer32", False)
                                 If regKeyNoEx35 IsNot Nothing Then
-                                    ext35_clsid = regKeyNoEx35.GetValue("", "N.A")
+                                    ext35_dllpath = regKeyNoEx35.GetValue("", "N.A")
 
-                                    dgv.Rows.Add(True, My.Resources.drivers, "[21-SHELLEX]**" & "HKCR\" & t3 & "\" & key, ext35_clsid)
+                                    dgv.Rows.Add(True, My.Resources.drivers, "[21-SHELLEX]**" & "HKCR\" & t3 & "\" & key, ext35_dllpath)
 
                                 Else
                                     Dim Wow6432Node_User_Key2 As RegistryKey
                                     Wow6432Node_User_Key2 = Registry.ClassesRoot.OpenSubKey("Wow6432Node\CLSID\" & ext35_GUID & "\InProcServer32", False)
                                     If Wow6432Node_User_Key2 IsNot Nothing Then
-                                        ext35_clsid = Wow6432Node_User_Key2.GetValue("", "N.A")
-                                        dgv.Rows.Add(True, My.Resources.drivers, "[21-SHELLEX]**" & "HKCR\" & t3 & "\" & key, ext35_clsid)
+                                        ext35_dllpath = Wow6432Node_User_Key2.GetValue("", "N.A")
+                                        dgv.Rows.Add(True, My.Resources.drivers, "[21-SHELLEX]**" & "HKCR\" & t3 & "\" & key, ext35_dllpath)
 
                                     Else
                                         dgv.Rows.Add(True, My.Resources.drivers, "[21-SHELLEX]**" & "HKCR\" & t3 & "\" & key, "N.A")
@@ -1325,15 +1325,15 @@ Partial Public Class Form1
                 Dim arrNames() As String = regkey_current.GetValueNames()
                 Dim i As Integer
                 For i = 0 To arrNames.Length - 1
-                    Dim regkey_pintaskbar_name As String = arrNames(i)
+                    Dim regkey_typeURL_name As String = arrNames(i)
                     mx2 += 1
-                    Dim regkey_pintaskbar_value As String = regkey_current.GetValue(regkey_pintaskbar_name)
-                    Dim mx3 As Match = Regex.Match(regkey_pintaskbar_value, "https?://")
+                    Dim regkey_typeURL_value As String = regkey_current.GetValue(regkey_typeURL_name)
+                    Dim mx3 As Match = Regex.Match(regkey_typeURL_value, "https?://")
                     If mx3.Success Then
-                        regkey_pintaskbar_value = Regex.Replace(regkey_pintaskbar_value, "https?://", "")
-                        regkey_pintaskbar_value = Regex.Replace(regkey_pintaskbar_value, "/.*", "")
-                        regkey_pintaskbar_value = Regex.Replace(regkey_pintaskbar_value, "^www\.", "")
-                        list20_arrayoutput.Add(regkey_pintaskbar_value)
+                        regkey_typeURL_value = Regex.Replace(regkey_typeURL_value, "https?://", "")
+                        regkey_typeURL_value = Regex.Replace(regkey_typeURL_value, "/.*", "")
+                        regkey_typeURL_value = Regex.Replace(regkey_typeURL_value, "^www\.", "")
+                        list20_arrayoutput.Add(regkey_typeURL_value)
                     End If
                 Next i
             End If
@@ -1346,13 +1346,13 @@ Partial Public Class Form1
                 Dim arrNames() As String = regkey_current.GetValueNames()
                 Dim i As Integer
                 For i = 0 To arrNames.Length - 1
-                    Dim regkey_pintaskbar_name As String = arrNames(i)
+                    Dim regkey_typeURL_name As String = arrNames(i)
                     mx2 += 1
-                    Dim regkey_pintaskbar_value As String = regkey_current.GetValue(regkey_pintaskbar_name)
+                    Dim regkey_typeURL_value As String = regkey_current.GetValue(regkey_typeURL_name)
                     ' Only typed Explorer paths that start with "\\" are kept.
-                    Dim mx3 As Match = Regex.Match(regkey_pintaskbar_value, "^\\\\.*")
+                    Dim mx3 As Match = Regex.Match(regkey_typeURL_value, "^\\\\.*")
                     If mx3.Success Then
-                        list20_arrayoutput.Add(regkey_pintaskbar_value)
+                        list20_arrayoutput.Add(regkey_typeURL_value)
                     End If
                 Next i
             End If
@@ -1375,9 +1375,9 @@ Partial Public Class Form1
         'ZoneMap 
         Try
             list20_arrayoutput.Clear()
-            Dim regkey_linkback_current As String = "Software\Microsoft\Windows\CurrentVersion\Internet Settings\ZoneMap\Domains"
+            Dim regkey_zonemap_current As String = "Software\Microsoft\Windows\CurrentVersion\Internet Settings\ZoneMap\Domains"
             Dim ext119_temp As String
-            regkey_current = Registry.CurrentUser.OpenSubKey(regkey_linkback_current, False)
+            regkey_current = Registry.CurrentUser.OpenSubKey(regkey_zonemap_current, False)
             mx2 = 0
             If regkey_current IsNot Nothing Then
 
@@ -1412,8 +1412,8 @@ Partial Public Class Form1
                 Dim arrNames() As String = regkey_current.GetValueNames()
                 Dim i As Integer
                 For i = 0 To arrNames.Length - 1
-                    Dim regkey_antispy_name As String = arrNames(i)
-                    list20_arrayoutput.Add(regkey_antispy_name)
+                    Dim regkey_allow_name As String = arrNames(i)
+                    list20_arrayoutput.Add(regkey_allow_name)
 
                 Next
                 If list20_arrayoutput.Count > 0 Then
@@ -1577,12 +1577,12 @@ Partial Public Class Form1
             End If
         Next
         list20_arrayoutput.Clear()
-        Dim tempshortcut As String = ""
+        Dim filepath As String = ""
         '#################################################################################### 
         frm3labelstring = "Getting Process Icons..."
         System.Threading.Thread.Sleep(lbl_timer)
         For mx2 = 0 To dgv.Rows.Count - 1
-            Dim clsid As String = dgv.Rows(mx2).Cells(2).Value.ToString
+            Dim rowname As String = dgv.Rows(mx2).Cells(2).Value.ToString
             Dim pathinfo As String = dgv.Rows(mx2).Cells(3).Value.ToString
             ' An empty path becomes "N.A" before any matching. Column 3 then has its quotes
             ' removed for display.
@@ -1594,7 +1594,7 @@ Partial Public Class Form1
             ' For other-browser extensions the icon is chosen by path substring, first match wins.
             ' "\opera" is tested late because it is the loosest pattern. Anything unmatched gets
             ' the generic plugin icon.
-            If clsid.Contains("[13-OTHPLUG]") Then
+            If rowname.Contains("[13-OTHPLUG]") Then
                 If LCase(pathinfo).Contains("\comodo\dragon\") Then
                     dgv.Rows(mx2).Cells(1).Value = My.Resources.dragon
                     GoTo skip_deep_check
@@ -1636,21 +1636,21 @@ Partial Public Class Form1
             ' pathinfo still has its quotes.
             Dim tmx2 As Match = Regex.Match(pathinfo, "([a-z]:\\.[^\<|\>|""|\*|\?|:|\/]*\.[a-z]{3})", RegexOptions.IgnoreCase)
             If tmx2.Success Then
-                tempshortcut = tmx2.Groups(1).Value
+                filepath = tmx2.Groups(1).Value
                 ' DLL paths get the generic icon without touching the file.
-                If tmx2.Groups(1).Value.ToString.ToLower.EndsWith(".dll") Then
+                If filepath.ToLower.EndsWith(".dll") Then
                     dgv.Rows(mx2).Cells(1).Value = My.Resources.drivers
                     GoTo skip_deep_check
                 End If
-                If File.Exists(tempshortcut) Then
+                If File.Exists(filepath) Then
                     Try
                         ' The ImageList is keyed by full path, so each file's icon is extracted
                         ' once and reused by every row that points at it.
-                        If Not ImageList1.Images.ContainsKey(tempshortcut) Then
-                            ProcessIcon = System.Drawing.Icon.ExtractAssociatedIcon(tempshortcut)
-                            ImageList1.Images.Add(tempshortcut, ProcessIcon)
+                        If Not ImageList1.Images.ContainsKey(filepath) Then
+                            ProcessIcon = System.Drawing.Icon.ExtractAssociatedIcon(filepath)
+                            ImageList1.Images.Add(filepath, ProcessIcon)
                         End If
-                        dgv.Rows(mx2).Cells(1).Value = ImageList1.Images(tempshortcut)
+                        dgv.Rows(mx2).Cells(1).Value = ImageList1.Images(filepath)
                     Catch ex As Exception
                         dgv.Rows(mx2).Cells(1).Value = My.Resources.notexists
                     End Try
@@ -1659,7 +1659,7 @@ Partial Public Class Form1
             End If
             dgv.Rows(mx2).Cells(1).Value = My.Resources.notexists
 skip_deep_check:
-            If clsid.Contains("05-SERVICE") Then
+            If rowname.Contains("05-SERVICE") Then
                 Dim t5 As Match = Regex.Match(pathinfo, "([a-z0-9_\.]+\.dll)", RegexOptions.IgnoreCase)
                 If t5.Success Then
                     ' Filter entries are lower-case names in square brackets, for example
@@ -1668,16 +1668,16 @@ skip_deep_check:
                         dgv.Rows(mx2).Cells(3).Style.BackColor = Color.LightBlue
                     End If
                 End If
-                ' clsid now holds only the bare service name, so the group match below no longer
+                ' rowname now holds only the bare service name, so the group match below no longer
                 ' applies to service rows. Services fall in group 05, below every colour range
                 ' anyway.
-                clsid = LCase(Regex.Replace(clsid, ".*\*\*", ""))
-                If filter_arraylist.filter_default_svc().Contains("[" & LCase(clsid) & "]") = False Then
+                rowname = LCase(Regex.Replace(rowname, ".*\*\*", ""))
+                If filter_arraylist.filter_default_svc().Contains("[" & rowname & "]") = False Then
                     dgv.Rows(mx2).Cells(2).Style.ForeColor = Color.Red
                 End If
             End If
 
-            Dim m_temp As Match = Regex.Match(clsid, "^\[(\d\d)-")
+            Dim m_temp As Match = Regex.Match(rowname, "^\[(\d\d)-")
             If m_temp.Success Then
                 ' Groups 40 and above get an AliceBlue name cell, groups 65 to 80 red text and
                 ' groups 50 to 56 blue text. These ranges depend on the numbers in the row tags.

@@ -51,7 +51,7 @@ Public NotInheritable Class ResourceStringEnumeration
         Try
             'in strArray(0) ist der vollständige Pfad + Dateiname, aber wie als Zeichenkette geschrieben: @%SystemRoot%...
             'deshalb wird mit RegEx der Wert aus %SystemRoot% extrahiert und neu zusammen gestellt.
-            Dim strDLLFileName As System.String = System.Text.RegularExpressions.Regex.Replace((strArray(0)).ToString, "@%SystemRoot%", Microsoft.VisualBasic.Interaction.Environ("windir"), System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+            Dim strDLLFileName As System.String = System.Text.RegularExpressions.Regex.Replace(strArray(0), "@%SystemRoot%", Microsoft.VisualBasic.Interaction.Environ("windir"), System.Text.RegularExpressions.RegexOptions.IgnoreCase)
 
             'in strArray(1) ist die StringID als negativer Wert, der erst einmal invertiert werden muss
             Dim uiStringID As UInt32 = CUInt(-CInt(strArray(1)))
@@ -64,7 +64,7 @@ Public NotInheritable Class ResourceStringEnumeration
         Catch ex As System.Exception
 
             'beim Auftreten eines Fehlers soll dieser ausgegeben werden
-            GetResourceString = ex.Message.ToString
+            GetResourceString = ex.Message
 
         Finally
 

@@ -6,10 +6,10 @@ Public Class common
         Dim array_suchstring As New List(Of String)
 
         For i = 0 To strrep.Length - 1
-            If "abcdefghijklmnopqrstuvwxyzABCDEFGHIJKLMNOPQRSTUVWXYZ0123456789".Contains(strrep.Substring(i, 1).ToString) Then
+            If "abcdefghijklmnopqrstuvwxyzABCDEFGHIJKLMNOPQRSTUVWXYZ0123456789".Contains(strrep.Substring(i, 1)) Then
 
 
-                array_suchstring.Add(strrep.Substring(i, 1).ToString)
+                array_suchstring.Add(strrep.Substring(i, 1))
 
             Else
 
